@@ -68,7 +68,7 @@ Partial Public Class Control
     End Sub
 
     Public Sub setSignal(ByVal xmlNode As System.Xml.XmlNode)
-        Dim sTemp As String = xmlNode.Attributes.Item("Value").Value
+        Dim sTemp As String = xmlNode.Attributes.ItemOf("Value").Value
         If sTemp = "1" Then
             picSignal.BackgroundImage = getImage("reds", Me.GetType.Assembly)
         ElseIf sTemp = "2" Then
@@ -97,16 +97,16 @@ Partial Public Class Control
     End Sub
 
     Public Sub setDate(ByVal xmlNode As System.Xml.XmlNode)
-        lblStart.Text = xmlNode.Attributes.Item("Start").Value
-        lblFinish.Text = xmlNode.Attributes.Item("Finish").Value
+        lblStart.Text = xmlNode.Attributes.ItemOf("Start").Value
+        lblFinish.Text = xmlNode.Attributes.ItemOf("Finish").Value
     End Sub
     Public Sub setEarnvalue(ByVal xmlNode As System.Xml.XmlNode)
-        Dim BAC As Single = CSng(xmlNode.Attributes.Item("BAC").Value)
-        Dim BCWS As Single = CSng(xmlNode.Attributes.Item("BCWS").Value)
-        Dim BCWP As Single = CSng(xmlNode.Attributes.Item("BCWP").Value)
-        Dim ACWP As Single = CSng(xmlNode.Attributes.Item("ACWP").Value)
-        Dim TIMEMax As Integer = CInt(xmlNode.Attributes.Item("TIMESum").Value)
-        Dim TIMEMark As Integer = CInt(xmlNode.Attributes.Item("TIMEValue").Value)
+        Dim BAC As Single = CSng(xmlNode.Attributes.ItemOf("BAC").Value)
+        Dim BCWS As Single = CSng(xmlNode.Attributes.ItemOf("BCWS").Value)
+        Dim BCWP As Single = CSng(xmlNode.Attributes.ItemOf("BCWP").Value)
+        Dim ACWP As Single = CSng(xmlNode.Attributes.ItemOf("ACWP").Value)
+        Dim TIMEMax As Integer = CInt(xmlNode.Attributes.ItemOf("TIMESum").Value)
+        Dim TIMEMark As Integer = CInt(xmlNode.Attributes.ItemOf("TIMEValue").Value)
         Dim fBCWP As Single = BAC / 3.5 * 4
 
         lblBCWP5.Text = fBCWP.ToString("0.00")
@@ -151,20 +151,20 @@ Partial Public Class Control
         lbl.Text = value
     End Sub
     Public Sub setWarp(ByVal xmlNode As System.Xml.XmlNode)
-        picWarpPlan.Tag = xmlNode.Attributes.Item("Plan").Value
-        picWarpCost.Tag = xmlNode.Attributes.Item("Cost").Value
+        picWarpPlan.Tag = xmlNode.Attributes.ItemOf("Plan").Value
+        picWarpCost.Tag = xmlNode.Attributes.ItemOf("Cost").Value
     End Sub
     Public Sub setPerformance(ByVal xmlNode As System.Xml.XmlNode)
-        picPerformancePlan.Tag = xmlNode.Attributes.Item("Plan").Value
-        picPerformanceCost.Tag = xmlNode.Attributes.Item("Cost").Value
+        picPerformancePlan.Tag = xmlNode.Attributes.ItemOf("Plan").Value
+        picPerformanceCost.Tag = xmlNode.Attributes.ItemOf("Cost").Value
     End Sub
     Public Sub setVariation(ByVal xmlNode As System.Xml.XmlNode)
-        picVariationConfig.Tag = xmlNode.Attributes.Item("Config").Value
-        picVariationRequire.Tag = xmlNode.Attributes.Item("Require").Value
+        picVariationConfig.Tag = xmlNode.Attributes.ItemOf("Config").Value
+        picVariationRequire.Tag = xmlNode.Attributes.ItemOf("Require").Value
     End Sub
     Public Sub setPersonnel(ByVal xmlNode As System.Xml.XmlNode)
-        picPersonnelLapse.Tag = xmlNode.Attributes.Item("Lapse").Value
-        picPersonnelOvertime.Tag = xmlNode.Attributes.Item("Overtime").Value
+        picPersonnelLapse.Tag = xmlNode.Attributes.ItemOf("Lapse").Value
+        picPersonnelOvertime.Tag = xmlNode.Attributes.ItemOf("Overtime").Value
     End Sub
 
     Dim loadFinish As Boolean = False
