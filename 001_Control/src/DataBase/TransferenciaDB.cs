@@ -119,6 +119,7 @@ namespace Control.DataBase
                 StoredProcedure.parametros.add();
                 StoredProcedure.parametros.add();
                 StoredProcedure.parametros.add();
+                StoredProcedure.parametros.add();
                 StoredProcedure.parametros.add(IdTransferencia);
                 DataSet objds = StoredProcedure.exec("Transferencia_pUP");
                 foreach (DataRow reader in objds.Tables[0].Rows)

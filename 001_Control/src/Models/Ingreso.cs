@@ -1,0 +1,15 @@
+namespace Control.Models
+{
+    public class Ingreso
+    {
+        public int IdIngreso { get; set; }
+        public string Nom_Cuenta { get; set; }
+        public short Año { get; set; }
+        public short Mes { get; set; }
+        public short Día { get; set; }
+        public string Concepto { get; set; }
+        public decimal Importe { get; set; }
+        public string Nota { get; set; }
+        public int IdSubTransaccion { get; set; }
+    }
+}
