@@ -46,7 +46,7 @@ namespace Control.Attributes
                     //Actualiza datos para la sesión 
                     SessionHelper.DatosGlobales(ls_acceso);
                 }
-
+                else
                 filterContext.Result = new RedirectToRouteResult(new System.Web.Routing.RouteValueDictionary(
                     new { controller = "Acceso", action = "Index" }));
             }

@@ -173,7 +173,7 @@ namespace Control.Controllers
                 tkn = Server.UrlEncode(tkn);
                 ViewBag.tkn = tkn;
                 List<Usuarios> lst = oUsuariosBL.DatosUsuarioToken(tkn);
-                if (lst != null)
+                if (lst.Count > 0)
                 {
                     return View();
                 }
@@ -192,7 +192,7 @@ namespace Control.Controllers
             string result = "";
             int resultado = 0;
             List<Usuarios> lst = oUsuariosBL.DatosUsuarioToken(tkn);
-            if (lst != null)
+            if (lst.Count > 0)
             {
                 string hashed = CryproHelper.ComputeHash(Password, CryproHelper.Supported_HA.SHA512, null);
                 lst[0].Password = hashed;
