@@ -1,6 +1,7 @@
 #!/usr/bin/env bash
 # Builds every part, starts the stand-ins and servers (scripts/services.sh), runs every test project
 # under tests/ with the xunit console runner under Mono (Xvfb for Windows Forms), then stops them.
+# The test runners get the motor stand-in's LD_PRELOAD library (Mono's SerialPort on a pty needs it).
 # Exits non-zero when the build or any test fails.
 set -u
 cd "$(dirname "$0")"
@@ -15,7 +16,7 @@ for proj in tests/*/*.csproj tests/*/*.vbproj; do
   name=$(basename "${proj%.*}")
   dll=$(dirname "$proj")/bin/Debug/net48/$name.dll
   echo "== $name"
-  xvfb-run -a mono "$xunit" "$dll" -noshadow -xml ".run/$name.xml" || rc=1
+  xvfb-run -a env LD_PRELOAD="$PWD/.run/libptymodem.so" mono "$xunit" "$dll" -noshadow -xml ".run/$name.xml" || rc=1
   p=$(grep -o ' passed="[0-9]*"' ".run/$name.xml" 2>/dev/null | head -1 | tr -dc 0-9)
   f=$(grep -o ' failed="[0-9]*"' ".run/$name.xml" 2>/dev/null | head -1 | tr -dc 0-9)
   [ -n "$p" ] || { rc=1; p=0; f=1; }

@@ -10,8 +10,7 @@ namespace Motor.Tests
 {
     /// <summary>
     /// Drives MainForm against the motor stand-in on /dev/ttyUSB0 (scripts/svc/60-motor.sh start).
-    /// Mono's SerialPort opens a pty only with the stand-in's LD_PRELOAD library loaded, so without it
-    /// the test runs itself again in a runner process that has it.
+    /// Mono's SerialPort opens a pty only with the stand-in's LD_PRELOAD library loaded (test.sh sets it).
     /// </summary>
     public class MainFormTests
     {
@@ -41,24 +40,6 @@ namespace Motor.Tests
         [Fact]
         public void ConnectSendParaAndStateComesBack()
         {
-            string preload = Path.Combine(Run, "libptymodem.so");
-            if (!File.ReadAllText("/proc/self/maps").Contains("libptymodem.so"))
-            {
-                Assert.True(File.Exists(preload), preload + " missing: start scripts/svc/60-motor.sh");
-                var start = new ProcessStartInfo("mono", string.Format("\"{0}\" \"{1}\" -noshadow -method {2}.{3}",
-                    Environment.GetCommandLineArgs()[0], new Uri(typeof(MainFormTests).Assembly.CodeBase).LocalPath,
-                    typeof(MainFormTests).FullName, nameof(ConnectSendParaAndStateComesBack)))
-                { UseShellExecute = false, RedirectStandardOutput = true, RedirectStandardError = true };
-                start.EnvironmentVariables["LD_PRELOAD"] = preload;
-                using (Process child = Process.Start(start))
-                {
-                    string output = child.StandardOutput.ReadToEnd() + child.StandardError.ReadToEnd();
-                    child.WaitForExit();
-                    Assert.True(child.ExitCode == 0, start.Arguments + "\n" + output);
-                }
-                return;
-            }
-
             long logStart = new FileInfo(Path.Combine(Run, "motor.log")).Length;
             using (MainForm form = new MainForm())
             {
