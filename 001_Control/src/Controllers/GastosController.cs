@@ -129,6 +129,7 @@ namespace Control.Controllers
 
 
 
+                IsSuccess = true;
                 result = "Se actualizo el gasto";
 
             }
