@@ -48,7 +48,7 @@ namespace Signin.Tests
             return m.Groups["s"].Success ? Regex.Unescape(m.Groups["s"].Value) : m.Groups["v"].Value;
         }
 
-        static string NewMail(string to, DateTime since)
+        static string NewMail(string to, string subject, DateTime since)
         {
             for (int n = 0; n < 50; n++)
             {
@@ -56,7 +56,7 @@ namespace Signin.Tests
                     foreach (string f in Directory.GetFiles(MailDir).Where(f => File.GetLastWriteTimeUtc(f) >= since.AddSeconds(-1)))
                     {
                         string text = File.ReadAllText(f);
-                        if (text.Contains(to))
+                        if (text.Contains(to) && text.Contains("Subject: " + subject))
                             return text;
                     }
                 Thread.Sleep(100);
@@ -125,7 +125,7 @@ namespace Signin.Tests
             string json = b.Post("/Account/Registrarme", "CorreoElectronico", mail, "Password", "Clave.123");
             Assert.Equal("Te registraste correctamente, ya puedes entrar al sistema.", Field(json, "Message"));
             Assert.NotEqual("0", Field(json, "Id"));
-            Assert.Contains("href='" + Site, Body(NewMail(mail, since)));
+            Assert.Contains("href='" + Site, Body(NewMail(mail, "Gracias por registrarte", since)));
 
             json = b.Post("/Account/Index", "email", mail, "password", "Clave.123");
             Assert.Equal("-1", Field(json, "Id"));
@@ -164,7 +164,7 @@ namespace Signin.Tests
             string json = b.Post("/Account/RecuperarCuenta", "CorreoElectronico", mail);
             Assert.StartsWith("Se envío un correo", Field(json, "Message"));
 
-            Match link = Regex.Match(Body(NewMail(mail, since)), "href='" + Regex.Escape(Site) + "(/Account/ResetPass/\\?tkn=[^']+)'");
+            Match link = Regex.Match(Body(NewMail(mail, "Recuperar cuenta", since)), "href='" + Regex.Escape(Site) + "(/Account/ResetPass/\\?tkn=[^']+)'");
             Assert.True(link.Success, "no ResetPass link in the mail");
             HttpResponseMessage form = b.Get(link.Groups[1].Value);
             Assert.Equal(HttpStatusCode.OK, form.StatusCode);
