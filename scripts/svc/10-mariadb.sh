@@ -2,21 +2,18 @@
 # MariaDB for the web application: own datadir $RUN/mariadb, 127.0.0.1:3307, socket $RUN/mariadb.sock.
 # Each start (re)creates database Control from 001_Control/src/App_Data/schema.sql; user control/control.
 #   bash scripts/svc/10-mariadb.sh start|stop      (ROOT = repo root, RUN = state dir)
-ROOT=${ROOT:-$(cd "$(dirname "$0")/../.." && pwd)}
-RUN=${RUN:-$ROOT/.run}
-mkdir -p "$RUN"
+. "$(dirname "$0")/../svc-common.sh"
 DATA=$RUN/mariadb
 SOCK=$RUN/mariadb.sock
 PID=$RUN/mariadb.pid
 LOG=$RUN/mariadb.log
 SCHEMA=$ROOT/001_Control/src/App_Data/schema.sql
 
-alive() { [ -f "$PID" ] && kill -0 "$(cat "$PID")" 2>/dev/null; }
 sql() { mariadb --no-defaults --socket="$SOCK" -uroot --default-character-set=utf8mb4 "$@"; }
 
 case $1 in
 start)
-  if ! alive; then
+  if ! alive "$PID"; then
     if [ ! -d "$DATA/mysql" ]; then
       mariadb-install-db --no-defaults --datadir="$DATA" --user=root --skip-test-db \
         --auth-root-authentication-method=socket >"$RUN/mariadb-install.log" 2>&1 \
@@ -44,7 +41,7 @@ start)
   echo "MariaDB on 127.0.0.1:3307 (socket $SOCK, log $LOG), database Control loaded"
   ;;
 stop)
-  if alive; then
+  if alive "$PID"; then
     p=$(cat "$PID")
     mariadb-admin --no-defaults --socket="$SOCK" -uroot shutdown >/dev/null 2>&1 || kill "$p" 2>/dev/null
     for n in $(seq 1 100); do kill -0 "$p" 2>/dev/null || break; sleep 0.1; done

@@ -1,29 +1,23 @@
 #!/usr/bin/env bash
 # xsp4 serving the web application 001_Control/src on http://127.0.0.1:8080/ (Debian's xsp4 with the host fix of stubs/XspFix).
 #   bash scripts/svc/40-xsp.sh start|stop      (ROOT = repo root, RUN = state dir; log $RUN/xsp.log)
-ROOT=${ROOT:-$(cd "$(dirname "$0")/../.." && pwd)}
-RUN=${RUN:-$ROOT/.run}
-mkdir -p "$RUN"
+. "$(dirname "$0")/../svc-common.sh"
 FIX=$ROOT/stubs/XspFix/bin/Debug/net48/XspFix.exe
 WEB=$ROOT/001_Control/src/bin/Control.Web.dll
 HOST=$RUN/xsp
 PID=$RUN/xsp.pid LOG=$RUN/xsp.log
 URL=http://127.0.0.1:8080/
 
-alive() { [ -f "$PID" ] && kill -0 "$(cat "$PID")" 2>/dev/null; }
-
 case $1 in
 start)
-  [ -f "$FIX" ] || dotnet build -nologo -v q "$ROOT/stubs/XspFix/XspFix.csproj" >"$RUN/xsp-build.log" 2>&1 \
-    || { echo "XspFix build failed, see $RUN/xsp-build.log"; exit 1; }
-  [ -f "$WEB" ] || dotnet build -nologo -v q "$ROOT/001_Control/web/Control.Web.csproj" >"$RUN/xsp-build.log" 2>&1 \
-    || { echo "web application build failed, see $RUN/xsp-build.log"; exit 1; }
+  build_missing "$FIX" "$ROOT/stubs/XspFix/XspFix.csproj" xspfix
+  build_missing "$WEB" "$ROOT/001_Control/web/Control.Web.csproj" web
   if [ ! -f "$HOST/xsp4.exe" ] || [ "$FIX" -nt "$HOST/xsp4.exe" ]; then
     mono "$FIX" /usr/lib/mono/4.5/xsp4.exe "$HOST" >"$RUN/xsp-fix.log" 2>&1 \
       || { echo "retargeting xsp4.exe failed, see $RUN/xsp-fix.log"; exit 1; }
   fi
   mkdir -p /tmp/control-mail
-  if ! alive; then
+  if ! alive "$PID"; then
     # xsp4 runs inside the application's domain and ends when ASP.NET recycles it (bin/ or Web.config
     # changed): the loop starts it again. Its own session, so stop ends the loop and xsp4 together.
     cd "$ROOT/001_Control/src"
@@ -33,19 +27,13 @@ start)
     echo $! >"$PID"
     cd - >/dev/null
   fi
-  for n in $(seq 1 300); do
-    if (exec 3<>/dev/tcp/127.0.0.1/8080) 2>/dev/null; then
-      # the first request compiles the application and its shared layout
-      curl -s -o /dev/null -m 120 "${URL}Acceso"
-      echo "xsp4 on $URL (log $LOG)"; exit 0
-    fi
-    alive || { echo "xsp4 did not start, see $LOG"; exit 1; }
-    sleep 0.1
-  done
-  echo "xsp4 did not answer, see $LOG"; exit 1
+  wait_port 127.0.0.1 8080 "$PID" xsp4
+  # the first request compiles the application and its shared layout
+  curl -s -o /dev/null -m 120 "${URL}Acceso"
+  echo "xsp4 on $URL (log $LOG)"
   ;;
 stop)
-  if alive; then
+  if alive "$PID"; then
     p=$(cat "$PID")
     kill -- "-$p" 2>/dev/null || kill "$p" 2>/dev/null
     for n in $(seq 1 50); do kill -0 "$p" 2>/dev/null || break; sleep 0.1; done

@@ -3,31 +3,23 @@
 # /dev/ttyUSB0, the stand-in's end $RUN/motor-pty. Also builds $RUN/libptymodem.so, the LD_PRELOAD library
 # that lets Mono's SerialPort set the modem lines of a pty.
 #   bash scripts/svc/60-motor.sh start|stop      (ROOT = repo root, RUN = state dir)
-ROOT=${ROOT:-$(cd "$(dirname "$0")/../.." && pwd)}
-RUN=${RUN:-$ROOT/.run}
-mkdir -p "$RUN"
+. "$(dirname "$0")/../svc-common.sh"
 DLL=$ROOT/stubs/MotorDevice/bin/Debug/net10.0/MotorDevice.dll
 SO=$RUN/libptymodem.so
 PORT=/dev/ttyUSB0
-
-alive() { [ -f "$1" ] && kill -0 "$(cat "$1")" 2>/dev/null; }
 
 case $1 in
 start)
   [ -f "$SO" ] || gcc -shared -fPIC -O2 -o "$SO" "$ROOT/stubs/MotorDevice/ptymodem.c" -ldl \
     || { echo "libptymodem.so build failed"; exit 1; }
-  [ -f "$DLL" ] || dotnet build -nologo -v q "$ROOT/stubs/MotorDevice/MotorDevice.csproj" >"$RUN/motor-build.log" 2>&1 \
-    || { echo "motor stand-in build failed, see $RUN/motor-build.log"; exit 1; }
+  build_missing "$DLL" "$ROOT/stubs/MotorDevice/MotorDevice.csproj" motor
   if ! alive "$RUN/motor-socat.pid"; then
     [ -L "$PORT" ] && rm -f "$PORT"; rm -f "$RUN/motor-pty"
     nohup socat PTY,link=$PORT,raw,echo=0 PTY,link="$RUN/motor-pty",raw,echo=0 >"$RUN/motor-socat.log" 2>&1 </dev/null &
     echo $! >"$RUN/motor-socat.pid"
     for n in $(seq 1 50); do [ -e "$PORT" ] && [ -e "$RUN/motor-pty" ] && break; sleep 0.1; done
   fi
-  if ! alive "$RUN/motor.pid"; then
-    nohup dotnet "$DLL" "$RUN/motor-pty" --id 1 --master 0 --version 258 >"$RUN/motor.log" 2>&1 </dev/null &
-    echo $! >"$RUN/motor.pid"
-  fi
+  launch "$RUN/motor.pid" "$RUN/motor.log" dotnet "$DLL" "$RUN/motor-pty" --id 1 --master 0 --version 258
   for n in $(seq 1 100); do
     grep -q "motor id" "$RUN/motor.log" 2>/dev/null && break
     alive "$RUN/motor.pid" || { echo "motor stand-in did not start, see $RUN/motor.log"; exit 1; }
@@ -37,11 +29,7 @@ start)
   ;;
 stop)
   for name in motor motor-socat; do
-    if alive "$RUN/$name.pid"; then
-      kill "$(cat "$RUN/$name.pid")" 2>/dev/null
-      for n in $(seq 1 30); do alive "$RUN/$name.pid" || break; sleep 0.1; done
-    fi
-    rm -f "$RUN/$name.pid"
+    stop_pid "$RUN/$name.pid"
   done
   exit 0
   ;;
