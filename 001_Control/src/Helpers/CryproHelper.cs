@@ -4,13 +4,11 @@ using System.Text;
 
 namespace Control.Helpers
 {
-    // Salted hashes of passwords and tokens: Base64 of hash bytes followed by the salt bytes.
+    // Salted SHA-512 hashes of passwords and tokens: Base64 of the hash bytes followed by the salt bytes.
     public static class CryproHelper
     {
         public enum Supported_HA
         {
-            SHA256,
-            SHA384,
             SHA512
         }
 
@@ -31,7 +29,7 @@ namespace Control.Helpers
             Buffer.BlockCopy(salt, 0, plainWithSalt, plain.Length, salt.Length);
 
             byte[] hashBytes;
-            using (HashAlgorithm algorithm = Create(hash))
+            using (HashAlgorithm algorithm = SHA512.Create())
             {
                 hashBytes = algorithm.ComputeHash(plainWithSalt);
             }
@@ -54,23 +52,13 @@ namespace Control.Helpers
                 return false;
             }
 
-            int hashSize = hash == Supported_HA.SHA256 ? 32 : hash == Supported_HA.SHA384 ? 48 : 64;
+            const int hashSize = 64;
             if (hashWithSalt.Length <= hashSize)
                 return false;
 
             byte[] salt = new byte[hashWithSalt.Length - hashSize];
             Buffer.BlockCopy(hashWithSalt, hashSize, salt, 0, salt.Length);
             return ComputeHash(plainText, hash, salt) == hashValue;
-        }
-
-        private static HashAlgorithm Create(Supported_HA hash)
-        {
-            switch (hash)
-            {
-                case Supported_HA.SHA256: return SHA256.Create();
-                case Supported_HA.SHA384: return SHA384.Create();
-                default: return SHA512.Create();
-            }
         }
     }
 }
