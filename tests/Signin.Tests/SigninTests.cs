@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Diagnostics;
 using System.IO;
 using System.Linq;
 using System.Net;
@@ -99,13 +100,19 @@ namespace Signin.Tests
         }
 
         [Fact]
-        public void Home_ListsUsersForTheSignedInUser()
+        public void Home_ListsUsersForTheFirstSignInAfterAStart()
         {
+            string root = AppDomain.CurrentDomain.BaseDirectory;
+            while (!File.Exists(Path.Combine(root, "scripts", "services.sh"))) root = Path.GetDirectoryName(root);
+            foreach (string verb in new[] { "stop", "start" })
+                Process.Start(new ProcessStartInfo("bash", "scripts/services.sh " + verb + " xsp") { WorkingDirectory = root, UseShellExecute = false }).WaitForExit();
             var b = new Browser();
             SignIn(b, "admingral", "Gral2024");
             HttpResponseMessage r = b.Get("/Home");
             Assert.Equal(HttpStatusCode.OK, r.StatusCode);
-            Assert.Contains("<table>", r.Content.ReadAsStringAsync().Result);
+            string page = r.Content.ReadAsStringAsync().Result;
+            Assert.Contains("<th>Rol</th>", page);
+            Assert.DoesNotContain("Activo", page);
         }
 
         [Fact]

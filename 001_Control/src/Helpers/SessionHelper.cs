@@ -22,6 +22,7 @@ namespace Control.Helpers
 
         public static void AddUserToSession(string datos, bool recordar)
         {
+            FormsAuthentication.Initialize();
             DateTime ahora = DateTime.Now;
             DateTime vence = recordar ? ahora.AddDays(30) : ahora.Add(FormsAuthentication.Timeout);
             FormsAuthenticationTicket ticket = new FormsAuthenticationTicket(1, datos, ahora, vence, recordar, datos, FormsAuthentication.FormsCookiePath);
