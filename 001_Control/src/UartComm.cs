@@ -43,14 +43,15 @@ namespace Control
             return Packet(CmdSendCan, id, data);
         }
 
-        /// <summary>The frame without its checksum and tail, or null unless raw is exactly one valid frame.</summary>
+        /// <summary>The frame at the start of raw without its checksum and tail, or null unless raw starts with a whole valid frame.</summary>
         public static byte[] UartDataUpacket(byte[] raw)
         {
-            if (raw == null || raw.Length < 7 || raw[0] != Head || raw[4] > 8 || raw.Length != 7 + raw[4])
+            if (raw == null || raw.Length < 7 || raw[0] != Head || raw[4] > 8 || raw.Length < 7 + raw[4])
                 return null;
-            if (raw[raw.Length - 1] != Tail || raw[raw.Length - 2] != Sum(raw, raw.Length - 2))
+            int length = 7 + raw[4];
+            if (raw[length - 1] != Tail || raw[length - 2] != Sum(raw, length - 2))
                 return null;
-            byte[] frame = new byte[raw.Length - 2];
+            byte[] frame = new byte[length - 2];
             System.Array.Copy(raw, frame, frame.Length);
             return frame;
         }

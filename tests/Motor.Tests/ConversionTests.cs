@@ -72,7 +72,8 @@ namespace Motor.Tests
             byte[] two = new byte[14];
             reply.CopyTo(two, 0);
             reply.CopyTo(two, 7);
-            Assert.Null(UartComm.UartDataUpacket(two));
+            Assert.Equal(new byte[] { 0xAA, 0x02, 0x02, 0x01, 0x00 }, UartComm.UartDataUpacket(two));
+            Assert.Null(UartComm.UartDataUpacket(new byte[] { 0x55, 0xAA, 0x02, 0x02, 0x01, 0x00, 0x05, 0x55 }));
         }
     }
 }
