@@ -47,6 +47,12 @@ public class RouterTests
         Assert.True(api.Token.oldVersion);
         Assert.Null(api.Token.SesInfo);
         Assert.False(string.IsNullOrEmpty(api.Token.TokInfo));
+        string before = DynamicXml.Parse(api.Request("net/net-mode", api.Token)).NetworkMode;
+        api.SwitchNetMode();
+        Assert.Equal(before == "00" ? "03" : "00", (string)DynamicXml.Parse(api.Request("net/net-mode", api.Token)).NetworkMode);
+        var wrong = new API(OldGateway, User, "wrong");
+        wrong.Login();
+        Assert.Null(wrong.Request("net/net-mode", wrong.Token));
     }
 
     [Fact]
