@@ -1,6 +1,5 @@
-// Stand-in for Microsoft SQL Server: turns EXEC statements and RPC calls into CALLs on MariaDB and their results into TDS tokens.
+// Stand-in for Microsoft SQL Server: turns SqlClient's sp_executesql calls (EXEC name @p0, ...) into CALLs on MariaDB and their results into TDS tokens.
 using System.Globalization;
-using System.Text;
 using MySqlConnector;
 
 namespace TdsServer;
@@ -34,167 +33,72 @@ public sealed class Executor
         CharacterSet = "utf8mb4",
     }.ConnectionString;
 
-    sealed class ProcError : Exception
-    {
-        public readonly int Number;
-        public ProcError(int number, string message) : base(message) { Number = number; }
-    }
-
-    // A SQL batch: statements separated by ';'; SET statements are accepted and ignored, EXEC runs a procedure.
-    public void RunBatch(string text, TokenWriter w)
-    {
-        bool failed = RunStatements(text, new Dictionary<string, object>(), w, true);
-        w.Done(TokenWriter.DoneToken, failed ? TokenWriter.DoneError : (ushort)0, 0, 0);
-    }
-
+    // sp_executesql (the only RPC SqlClient sends for a parameterized command): "EXEC name @p0, @p1, ..." with the values as parameters.
     public void RunRpc(RpcRequest req, TokenWriter w, bool last)
     {
         bool failed;
-        string name = req.ProcName;
-        if (req.ProcId == RpcExecuteSql || string.Equals(name, "sp_executesql", StringComparison.OrdinalIgnoreCase))
-        {
-            string text = req.Params.Count > 0 ? req.Params[0].value as string : null;
-            var vars = new Dictionary<string, object>(StringComparer.OrdinalIgnoreCase);
-            for (int i = 2; i < req.Params.Count; i++) vars[req.Params[i].name] = req.Params[i].value;
-            failed = text == null
-                ? Fail(w, 8144, "sp_executesql expects the statement as its first parameter.", "sp_executesql")
-                : RunStatements(text, vars, w, false);
-        }
-        else if (name != null)
-        {
-            failed = !CallProc(name, req.Params, w);
-        }
+        string text = req.Params.Count > 0 ? req.Params[0].value as string : null;
+        if (req.ProcId != RpcExecuteSql)
+            failed = Fail(w, 2812, $"Procedure id {req.ProcId} is not supported by this server.");
+        else if (text == null)
+            failed = Fail(w, 8144, "sp_executesql expects the statement as its first parameter.");
         else
         {
-            failed = Fail(w, 2812, $"Procedure id {req.ProcId} is not supported by this server.", "");
+            var vars = new Dictionary<string, object>(StringComparer.OrdinalIgnoreCase);
+            for (int i = 2; i < req.Params.Count; i++) vars[req.Params[i].name] = req.Params[i].value;
+            failed = !RunExec(text, vars, w);
         }
         w.ReturnStatus(failed ? -6 : 0);
         ushort status = (ushort)((failed ? TokenWriter.DoneError : 0) | (last ? 0 : TokenWriter.DoneMore));
         w.Done(TokenWriter.DoneProcToken, status, TokenWriter.CmdExecute, 0);
     }
 
-    bool Fail(TokenWriter w, int number, string message, string proc)
+    bool Fail(TokenWriter w, int number, string message)
     {
         _log($"error {number}: {message}");
-        w.Error(number, 1, 16, message, proc, 1);
+        w.Error(number, 1, 16, message, "", 1);
         w.Done(TokenWriter.DoneInProcToken, TokenWriter.DoneMore | TokenWriter.DoneError, 0, 0);
         return true;
     }
 
-    // Runs each statement; returns true when one failed (the rest are skipped). In a batch each EXEC ends with
-    // RETURNSTATUS + DONEPROC; inside sp_executesql the RPC's own DONEPROC closes the call.
-    bool RunStatements(string text, Dictionary<string, object> vars, TokenWriter w, bool inBatch)
+    // Reads "EXEC name @p0, @p1, ..." and calls the procedure with the variables' values in that order.
+    bool RunExec(string text, Dictionary<string, object> vars, TokenWriter w)
     {
-        foreach (string stmt in SplitStatements(text))
+        var p = new SqlText(text);
+        var args = new List<object>();
+        string verb = p.Word(), proc = p.Word();
+        if (!string.Equals(verb, "EXEC", StringComparison.OrdinalIgnoreCase) || proc == null)
+            return !Fail(w, 102, $"Only 'EXEC name @p0, ...' is supported by this server: '{Short(text.Trim())}'.");
+        while (!p.AtEnd)
         {
-            var p = new SqlText(stmt);
-            string verb = p.Word();
-            if (verb == null) continue;
-            switch (verb.ToUpperInvariant())
-            {
-                case "SET":
-                    _log("batch: " + stmt.Trim());
-                    continue;
-                case "EXEC":
-                case "EXECUTE":
-                    break;
-                default:
-                    return Fail(w, 102, $"Only EXEC and SET statements are supported by this server: '{Short(stmt.Trim())}'.", "");
-            }
-            string proc;
-            var args = new List<(string name, object value)>();
-            try
-            {
-                proc = p.ObjectName();
-                if (proc == null) throw new FormatException("procedure name expected after EXEC");
-                while (!p.AtEnd)
-                {
-                    if (args.Count > 0 && !p.Take(',')) throw new FormatException("',' expected");
-                    string argName = null;
-                    if (p.Peek() == '@')
-                    {
-                        string varName = p.Variable();
-                        if (p.Take('='))
-                        {
-                            argName = varName;
-                        }
-                        else
-                        {
-                            if (!vars.TryGetValue(varName, out object value))
-                                throw new FormatException($"Must declare the scalar variable \"{varName}\".");
-                            p.Word("OUTPUT", "OUT");
-                            args.Add((null, value));
-                            continue;
-                        }
-                    }
-                    args.Add((argName, p.Literal(vars)));
-                    p.Word("OUTPUT", "OUT");
-                }
-            }
-            catch (FormatException ex)
-            {
-                return Fail(w, 102, ex.Message, "");
-            }
-            if (!CallProc(proc, args, w)) return true;
-            if (inBatch)
-            {
-                w.ReturnStatus(0);
-                w.Done(TokenWriter.DoneProcToken, TokenWriter.DoneMore, TokenWriter.CmdExecute, 0);
-            }
+            if (args.Count > 0 && !p.Take(','))
+                return !Fail(w, 102, $"Incorrect syntax near '{Short(text.Trim())}': ',' expected.");
+            string name = p.Variable();
+            if (!vars.TryGetValue(name, out object value))
+                return !Fail(w, 137, $"Must declare the scalar variable \"{name}\".");
+            args.Add(value);
         }
-        return false;
+        return CallProc(proc, args, w);
     }
 
-    static IEnumerable<string> SplitStatements(string text)
-    {
-        var sb = new StringBuilder();
-        bool quoted = false;
-        foreach (char c in text)
-        {
-            if (c == '\'') quoted = !quoted;
-            if (c == ';' && !quoted)
-            {
-                yield return sb.ToString();
-                sb.Clear();
-            }
-            else sb.Append(c);
-        }
-        yield return sb.ToString();
-    }
-
-    // CALL name(?, ...) on MariaDB: values by position (or by name when named), missing trailing ones NULL.
-    bool CallProc(string proc, List<(string name, object value)> args, TokenWriter w)
+    // CALL name(?, ...) on MariaDB: values by position, missing trailing ones NULL.
+    bool CallProc(string proc, List<object> args, TokenWriter w)
     {
         var results = new List<(List<Column> cols, List<object[]> rows)>();
-        string shown = proc + "(" + string.Join(", ", args.Select(a => (a.name != null && a.name != "" ? a.name + "=" : "") + Show(a.value))) + ")";
+        string shown = proc + "(" + string.Join(", ", args.Select(Show)) + ")";
         try
         {
             using var conn = new MySqlConnection(ConnectionString);
             conn.Open();
-            var names = new List<string>();
+            var values = new List<object>(args);
             using (var q = new MySqlCommand(
-                "SELECT PARAMETER_NAME FROM information_schema.PARAMETERS WHERE SPECIFIC_SCHEMA = DATABASE() " +
-                "AND SPECIFIC_NAME = @name AND ROUTINE_TYPE = 'PROCEDURE' AND ORDINAL_POSITION > 0 ORDER BY ORDINAL_POSITION", conn))
+                "SELECT COUNT(*) FROM information_schema.PARAMETERS WHERE SPECIFIC_SCHEMA = DATABASE() " +
+                "AND SPECIFIC_NAME = @name AND ROUTINE_TYPE = 'PROCEDURE' AND ORDINAL_POSITION > 0", conn))
             {
                 q.Parameters.AddWithValue("@name", proc);
-                using var r = q.ExecuteReader();
-                while (r.Read()) names.Add(r.GetString(0));
+                long count = Convert.ToInt64(q.ExecuteScalar());
+                while (values.Count < count) values.Add(DBNull.Value);
             }
-            var values = new List<object>();
-            int position = 0;
-            foreach (var (argName, value) in args)
-            {
-                int index = position++;
-                if (!string.IsNullOrEmpty(argName))
-                {
-                    string bare = argName.TrimStart('@');
-                    index = names.FindIndex(n => string.Equals(n.TrimStart('@'), bare, StringComparison.OrdinalIgnoreCase));
-                    if (index < 0) throw new ProcError(8145, $"{argName} is not a parameter for procedure {proc}.");
-                }
-                while (values.Count <= index) values.Add(DBNull.Value);
-                values[index] = value;
-            }
-            while (values.Count < names.Count) values.Add(DBNull.Value);
 
             using var cmd = new MySqlCommand(
                 "CALL `" + proc.Replace("`", "``") + "`(" + string.Join(", ", values.Select(_ => "?")) + ")", conn);
@@ -221,11 +125,6 @@ public sealed class Executor
             }
             _log($"CALL {shown} -> {results.Count} result set(s), {results.Sum(r => r.rows.Count)} row(s)");
             return true;
-        }
-        catch (ProcError ex)
-        {
-            _log($"CALL {shown} -> error {ex.Number}: {ex.Message}");
-            w.Error(ex.Number, 1, 16, ex.Message, proc, 1);
         }
         catch (MySqlException ex)
         {
@@ -326,7 +225,7 @@ public sealed class Executor
     };
 }
 
-// Minimal reader of the statement text: words, object names, @variables and literals.
+// Minimal reader of the statement text: words and @variables.
 sealed class SqlText
 {
     readonly string _s;
@@ -336,18 +235,11 @@ sealed class SqlText
 
     void Space()
     {
-        while (_i < _s.Length)
-        {
-            if (char.IsWhiteSpace(_s[_i])) _i++;
-            else if (_s[_i] == '-' && _i + 1 < _s.Length && _s[_i + 1] == '-')
-                while (_i < _s.Length && _s[_i] != '\n') _i++;
-            else break;
-        }
+        while (_i < _s.Length && char.IsWhiteSpace(_s[_i])) _i++;
     }
 
     public bool AtEnd { get { Space(); return _i >= _s.Length; } }
-    public char Peek() { Space(); return _i < _s.Length ? _s[_i] : '\0'; }
-    public bool Take(char c) { if (Peek() != c) return false; _i++; return true; }
+    public bool Take(char c) { Space(); if (_i >= _s.Length || _s[_i] != c) return false; _i++; return true; }
 
     static bool IsIdent(char c) => char.IsLetterOrDigit(c) || c == '_' || c == '$' || c == '#';
 
@@ -359,79 +251,14 @@ sealed class SqlText
         return _i > start ? _s.Substring(start, _i - start) : null;
     }
 
-    // Consumes the next word only when it is one of those given.
-    public void Word(params string[] accepted)
-    {
-        int save = _i;
-        string w = Word();
-        if (w == null || !accepted.Any(a => a.Equals(w, StringComparison.OrdinalIgnoreCase))) _i = save;
-    }
-
-    // [db].[schema].name: the last part.
-    public string ObjectName()
-    {
-        string last = null;
-        do
-        {
-            Space();
-            if (Take('['))
-            {
-                int end = _s.IndexOf(']', _i);
-                if (end < 0) return null;
-                last = _s.Substring(_i, end - _i);
-                _i = end + 1;
-            }
-            else last = Word();
-        } while (_i < _s.Length && _s[_i] == '.' && ++_i > 0);
-        return last;
-    }
-
+    // An @variable, or the text up to the next comma when none stands there.
     public string Variable()
     {
         Space();
-        int start = _i++;
-        while (_i < _s.Length && (IsIdent(_s[_i]) || _s[_i] == '@')) _i++;
-        return _s.Substring(start, _i - start);
-    }
-
-    public object Literal(Dictionary<string, object> vars)
-    {
-        char c = Peek();
-        if (c == '@')
-        {
-            string name = Variable();
-            if (!vars.TryGetValue(name, out object v)) throw new FormatException($"Must declare the scalar variable \"{name}\".");
-            return v;
-        }
-        if (c == 'N' && _i + 1 < _s.Length && _s[_i + 1] == '\'') { _i++; c = '\''; }
-        if (c == '\'')
-        {
-            var sb = new StringBuilder();
-            _i++;
-            while (true)
-            {
-                if (_i >= _s.Length) throw new FormatException("Unclosed quotation mark.");
-                if (_s[_i] == '\'')
-                {
-                    if (_i + 1 < _s.Length && _s[_i + 1] == '\'') { sb.Append('\''); _i += 2; continue; }
-                    _i++;
-                    return sb.ToString();
-                }
-                sb.Append(_s[_i++]);
-            }
-        }
-        if (char.IsDigit(c) || c == '-' || c == '+' || c == '.')
-        {
-            int start = _i++;
-            while (_i < _s.Length && (char.IsDigit(_s[_i]) || _s[_i] == '.')) _i++;
-            string num = _s.Substring(start, _i - start);
-            if (!num.Contains('.') && long.TryParse(num, NumberStyles.AllowLeadingSign, CultureInfo.InvariantCulture, out long l))
-                return l >= int.MinValue && l <= int.MaxValue ? (object)(int)l : l;
-            return decimal.Parse(num, NumberStyles.Number, CultureInfo.InvariantCulture);
-        }
-        string word = Word();
-        if (word != null && (word.Equals("NULL", StringComparison.OrdinalIgnoreCase) || word.Equals("DEFAULT", StringComparison.OrdinalIgnoreCase)))
-            return DBNull.Value;
-        throw new FormatException($"Incorrect syntax near '{word ?? c.ToString()}'.");
+        int start = _i;
+        if (_i < _s.Length && _s[_i] == '@') _i++;
+        while (_i < _s.Length && IsIdent(_s[_i])) _i++;
+        if (_i == start) while (_i < _s.Length && _s[_i] != ',') _i++;
+        return _s.Substring(start, _i - start).Trim();
     }
 }

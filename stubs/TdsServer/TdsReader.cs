@@ -1,4 +1,4 @@
-// Stand-in for Microsoft SQL Server: reads client requests (SQL batch text, RPC calls and their typed parameters).
+// Stand-in for Microsoft SQL Server: reads client requests (RPC calls and their typed parameters).
 using System.Buffers.Binary;
 using System.Numerics;
 using System.Text;
@@ -22,7 +22,6 @@ public sealed class TdsReader
     public ulong ULong() { var v = BinaryPrimitives.ReadUInt64LittleEndian(_b.AsSpan(Pos)); Pos += 8; return v; }
     public byte[] Bytes(int n) { var v = _b.AsSpan(Pos, n).ToArray(); Pos += n; return v; }
     public string Chars(int n) { var v = Encoding.Unicode.GetString(_b, Pos, n * 2); Pos += n * 2; return v; }
-    public string Rest() { var v = Encoding.Unicode.GetString(_b, Pos, _b.Length - Pos); Pos = _b.Length; return v; }
 
     // TDS 7.2+ requests start with ALL_HEADERS (total length includes its own 4 bytes).
     public void SkipAllHeaders()
@@ -271,10 +270,9 @@ public sealed class TdsReader
     }
 }
 
-// One RPC call of a request: the procedure (by name or well-known id) and its parameters in order.
+// One RPC call of a request: the procedure's well-known id and its parameters in order.
 public sealed class RpcRequest
 {
-    public string ProcName;
     public int ProcId;
     public List<(string name, object value)> Params = new List<(string, object)>();
 
@@ -287,8 +285,8 @@ public sealed class RpcRequest
         {
             var req = new RpcRequest();
             ushort nameLen = r.UShort();
-            if (nameLen == 0xFFFF) req.ProcId = r.UShort();
-            else req.ProcName = r.Chars(nameLen);
+            if (nameLen != 0xFFFF) throw new InvalidDataException("procedures are called by id only (sp_executesql)");
+            req.ProcId = r.UShort();
             r.UShort();                                           // option flags
             while (!r.AtEnd)
             {

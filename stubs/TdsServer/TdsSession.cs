@@ -8,7 +8,7 @@ namespace TdsServer;
 public sealed class TdsSession
 {
     // TDS packet types
-    const byte PktSqlBatch = 0x01, PktRpc = 0x03, PktReply = 0x04, PktAttention = 0x06,
+    const byte PktRpc = 0x03, PktReply = 0x04, PktAttention = 0x06,
         PktLogin7 = 0x10, PktPrelogin = 0x12;
 
     readonly TcpClient _client;
@@ -46,13 +46,12 @@ public sealed class TdsSession
                 {
                     case PktPrelogin: OnPrelogin(msg); break;
                     case PktLogin7: OnLogin(msg); break;
-                    case PktSqlBatch: OnBatch(msg); break;
                     case PktRpc: OnRpc(msg); break;
                     case PktAttention: OnAttention(); break;
                     default:
                         Log($"unsupported request type 0x{type:X2}");
                         var w = new TokenWriter();
-                        w.Error(40000, 1, 16, $"Request type 0x{type:X2} (transactions, bulk load) is not supported by this server.", "", 1);
+                        w.Error(40000, 1, 16, $"Request type 0x{type:X2} (SQL batches, transactions, bulk load) is not supported by this server.", "", 1);
                         w.Done(TokenWriter.DoneToken, TokenWriter.DoneError, 0, 0);
                         Send(w.ToArray());
                         break;
@@ -187,16 +186,6 @@ public sealed class TdsSession
         int off = BinaryPrimitives.ReadUInt16LittleEndian(msg.AsSpan(at));
         int len = BinaryPrimitives.ReadUInt16LittleEndian(msg.AsSpan(at + 2));
         return len == 0 ? "" : Encoding.Unicode.GetString(msg, off, len * 2);
-    }
-
-    void OnBatch(byte[] msg)
-    {
-        var r = new TdsReader(msg);
-        r.SkipAllHeaders();
-        string text = r.Rest();
-        var w = new TokenWriter();
-        new Executor(_settings, _database, s => Log(s)).RunBatch(text, w);
-        Send(w.ToArray());
     }
 
     void OnRpc(byte[] msg)
