@@ -96,18 +96,18 @@ static class Program
             case "/api/user/login" when req.HttpMethod == "POST":
                 var login = XDocument.Parse(body).Root;
                 string name = (string)login.Element("Username");
-                bool ok = oldFirmware
-                    ? name == user && (string)login.Element("Password") == Convert.ToBase64String(Encoding.UTF8.GetBytes(password))
-                    : session != null && (string)login.Element("password_type") == "4" && name == user
-                      && (string)login.Element("Password") == Sha256Base64(user + Sha256Base64(password) + session.Token);
-                if (ok && oldFirmware)
-                {
-                    // Old firmware has no SesTokInfo: the login opens the session and sends its id as a cookie.
-                    sessions[sid = Random(16)] = session = new Session();
-                    ctx.Response.AppendCookie(new Cookie("SessionID", sid, "/"));
-                }
+                bool ok = name == user && (oldFirmware
+                    ? (string)login.Element("Password") == Convert.ToBase64String(Encoding.UTF8.GetBytes(password))
+                    : session != null && (string)login.Element("password_type") == "4"
+                      && (string)login.Element("Password") == Sha256Base64(user + Sha256Base64(password) + session.Token));
                 if (ok)
                 {
+                    if (oldFirmware)
+                    {
+                        // Old firmware has no SesTokInfo: the login opens the session and sends its id as a cookie.
+                        sessions[sid = Random(16)] = session = new Session();
+                        ctx.Response.AppendCookie(new Cookie("SessionID", sid, "/"));
+                    }
                     session.LoggedIn = true;
                     session.Token = freshToken = Random(16);
                     reply = "<response>OK</response>";

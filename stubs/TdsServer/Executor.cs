@@ -46,7 +46,7 @@ public sealed class Executor
         {
             var vars = new Dictionary<string, object>(StringComparer.OrdinalIgnoreCase);
             for (int i = 2; i < req.Params.Count; i++) vars[req.Params[i].name] = req.Params[i].value;
-            failed = !RunExec(text, vars, w);
+            failed = RunExec(text, vars, w);
         }
         w.ReturnStatus(failed ? -6 : 0);
         ushort status = (ushort)((failed ? TokenWriter.DoneError : 0) | (last ? 0 : TokenWriter.DoneMore));
@@ -61,24 +61,24 @@ public sealed class Executor
         return true;
     }
 
-    // Reads "EXEC name @p0, @p1, ..." and calls the procedure with the variables' values in that order.
+    // Reads "EXEC name @p0, @p1, ..." and calls the procedure with the variables' values in that order; true when it failed.
     bool RunExec(string text, Dictionary<string, object> vars, TokenWriter w)
     {
         var p = new SqlText(text);
         var args = new List<object>();
         string verb = p.Word(), proc = p.Word();
         if (!string.Equals(verb, "EXEC", StringComparison.OrdinalIgnoreCase) || proc == null)
-            return !Fail(w, 102, $"Only 'EXEC name @p0, ...' is supported by this server: '{Short(text.Trim())}'.");
+            return Fail(w, 102, $"Only 'EXEC name @p0, ...' is supported by this server: '{Short(text.Trim())}'.");
         while (!p.AtEnd)
         {
             if (args.Count > 0 && !p.Take(','))
-                return !Fail(w, 102, $"Incorrect syntax near '{Short(text.Trim())}': ',' expected.");
+                return Fail(w, 102, $"Incorrect syntax near '{Short(text.Trim())}': ',' expected.");
             string name = p.Variable();
             if (!vars.TryGetValue(name, out object value))
-                return !Fail(w, 137, $"Must declare the scalar variable \"{name}\".");
+                return Fail(w, 137, $"Must declare the scalar variable \"{name}\".");
             args.Add(value);
         }
-        return CallProc(proc, args, w);
+        return !CallProc(proc, args, w);
     }
 
     // CALL name(?, ...) on MariaDB: values by position, missing trailing ones NULL.
