@@ -65,6 +65,7 @@ Partial Public Class Control
             End Select
         Next
         loadFinish = True
+        Me.Invalidate(True)
     End Sub
 
     Public Sub setSignal(ByVal xmlNode As System.Xml.XmlNode)
@@ -128,13 +129,14 @@ Partial Public Class Control
             picBCWS.Left = picBCWP.Left - picBCWS.Width / 2
         Else
             picBCWS.Left = picBCWP.Left - picBCWS.Width / 2 + picEarn1.Width * BCWS / fBCWP
-            picBCWP.Width *= BCWP / fBCWP
-            picACWP.Width *= ACWP / fBCWP
+            ' Full scale is the inside of the frame, one pixel in from each side.
+            picBCWP.Width = (picEarn1.Width - 2) * BCWP / fBCWP
+            picACWP.Width = (picEarn2.Width - 2) * ACWP / fBCWP
         End If
         If TIMEMax = 0 Then
             picTIME.Width = 0
         Else
-            picTIME.Width = picTIME.Width * (TIMEMark / TIMEMax)
+            picTIME.Width = (picEarn3.Width - 2) * (TIMEMark / TIMEMax)
         End If
         If BAC = 0 Then
             picBAC.Left = picBCWP.Left - picBAC.Width / 2
@@ -187,18 +189,18 @@ Partial Public Class Control
             br = Brushes.Red
         End If
         Dim pt(2) As Point
-        Dim iY As Integer = (1.3 - CSng(pic.Tag)) / (1.3 - 0.7) * (e.ClipRectangle.Height - e.ClipRectangle.Width)
+        Dim iY As Integer = (1.3 - CSng(pic.Tag)) / (1.3 - 0.7) * (pic.ClientRectangle.Height - pic.ClientRectangle.Width)
         If iY < 0 Then
             iY = 0
         End If
-        If iY > (e.ClipRectangle.Height - e.ClipRectangle.Width) Then
-            iY = e.ClipRectangle.Height - e.ClipRectangle.Width
+        If iY > (pic.ClientRectangle.Height - pic.ClientRectangle.Width) Then
+            iY = pic.ClientRectangle.Height - pic.ClientRectangle.Width
         End If
-        pt(0) = New Point(0, iY + e.ClipRectangle.Width / 2)
-        pt(1) = New Point(e.ClipRectangle.Width, pt(0).Y - e.ClipRectangle.Width / 2)
-        pt(2) = New Point(e.ClipRectangle.Width, pt(0).Y + e.ClipRectangle.Width / 2)
+        pt(0) = New Point(0, iY + pic.ClientRectangle.Width / 2)
+        pt(1) = New Point(pic.ClientRectangle.Width, pt(0).Y - pic.ClientRectangle.Width / 2)
+        pt(2) = New Point(pic.ClientRectangle.Width, pt(0).Y + pic.ClientRectangle.Width / 2)
         e.Graphics.FillPolygon(br, pt)
-        e.Graphics.DrawClosedCurve(New Pen(Color.Black, 1), pt)
+        e.Graphics.DrawClosedCurve(Pens.Black, pt)
 
     End Sub
     Private Sub picPersent_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles picWarpPlan.Paint, picWarpCost.Paint
@@ -221,18 +223,18 @@ Partial Public Class Control
             br = Brushes.Red
         End If
         Dim pt(2) As Point
-        Dim iY As Integer = (30 - CSng(pic.Tag)) / 60 * (e.ClipRectangle.Height - e.ClipRectangle.Width)
+        Dim iY As Integer = (30 - CSng(pic.Tag)) / 60 * (pic.ClientRectangle.Height - pic.ClientRectangle.Width)
         If iY < 0 Then
             iY = 0
         End If
-        If iY > (e.ClipRectangle.Height - e.ClipRectangle.Width) Then
-            iY = e.ClipRectangle.Height - e.ClipRectangle.Width
+        If iY > (pic.ClientRectangle.Height - pic.ClientRectangle.Width) Then
+            iY = pic.ClientRectangle.Height - pic.ClientRectangle.Width
         End If
-        pt(0) = New Point(0, iY + e.ClipRectangle.Width / 2)
-        pt(1) = New Point(e.ClipRectangle.Width, pt(0).Y - e.ClipRectangle.Width / 2)
-        pt(2) = New Point(e.ClipRectangle.Width, pt(0).Y + e.ClipRectangle.Width / 2)
+        pt(0) = New Point(0, iY + pic.ClientRectangle.Width / 2)
+        pt(1) = New Point(pic.ClientRectangle.Width, pt(0).Y - pic.ClientRectangle.Width / 2)
+        pt(2) = New Point(pic.ClientRectangle.Width, pt(0).Y + pic.ClientRectangle.Width / 2)
         e.Graphics.FillPolygon(br, pt)
-        e.Graphics.DrawClosedCurve(New Pen(Color.Black, 1), pt)
+        e.Graphics.DrawClosedCurve(Pens.Black, pt)
 
     End Sub
     Private Sub picSingle_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles _
@@ -252,18 +254,18 @@ Partial Public Class Control
             br = Brushes.Red
         End If
         Dim pt(2) As Point
-        Dim iY As Integer = (30 - CSng(pic.Tag)) / 30 * (e.ClipRectangle.Height - e.ClipRectangle.Width)
+        Dim iY As Integer = (30 - CSng(pic.Tag)) / 30 * (pic.ClientRectangle.Height - pic.ClientRectangle.Width)
         If iY < 0 Then
             iY = 0
         End If
-        If iY > (e.ClipRectangle.Height - e.ClipRectangle.Width) Then
-            iY = e.ClipRectangle.Height - e.ClipRectangle.Width
+        If iY > (pic.ClientRectangle.Height - pic.ClientRectangle.Width) Then
+            iY = pic.ClientRectangle.Height - pic.ClientRectangle.Width
         End If
-        pt(0) = New Point(0, iY + e.ClipRectangle.Width / 2)
-        pt(1) = New Point(e.ClipRectangle.Width, pt(0).Y - e.ClipRectangle.Width / 2)
-        pt(2) = New Point(e.ClipRectangle.Width, pt(0).Y + e.ClipRectangle.Width / 2)
+        pt(0) = New Point(0, iY + pic.ClientRectangle.Width / 2)
+        pt(1) = New Point(pic.ClientRectangle.Width, pt(0).Y - pic.ClientRectangle.Width / 2)
+        pt(2) = New Point(pic.ClientRectangle.Width, pt(0).Y + pic.ClientRectangle.Width / 2)
         e.Graphics.FillPolygon(br, pt)
-        e.Graphics.DrawClosedCurve(New Pen(Color.Black, 1), pt)
+        e.Graphics.DrawClosedCurve(Pens.Black, pt)
 
 
     End Sub

@@ -213,7 +213,7 @@ namespace Control
 
                         serialPort.Open();
                     }
-                    catch { }
+                    catch (Exception ex) { MessageBox.Show(ex.Message, "Operational Indication", MessageBoxButtons.OK, MessageBoxIcon.Warning); }
                     if (serialPort.IsOpen)
                     {
                         Enable_SerialPort_RelatedWidget(true);
@@ -601,6 +601,12 @@ namespace Control
 
         private void button_Can2Para_Click(object sender, EventArgs e)
         {
+            foreach (TextBox box in new[] { textBox_CanData0, textBox_CanData1, textBox_CanData2, textBox_CanData3, textBox_CanData4, textBox_CanData5, textBox_CanData6, textBox_CanData7 })
+                if (box.Text == "")
+                {
+                    MessageBox.Show("Please fill in every CAN data byte", "Operational Indication", MessageBoxButtons.OK, MessageBoxIcon.Warning);
+                    return;
+                }
             byte[] data = { byte.Parse(textBox_CanData0.Text, System.Globalization.NumberStyles.HexNumber),
                 byte.Parse(textBox_CanData1.Text, System.Globalization.NumberStyles.HexNumber),
                 byte.Parse(textBox_CanData2.Text, System.Globalization.NumberStyles.HexNumber),

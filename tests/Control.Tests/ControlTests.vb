@@ -74,6 +74,21 @@ Public Class ControlTests
     End Sub
 
     <Fact>
+    Public Sub PerformanceMarkerKeepsItsPlaceOnAPartialRepaint()
+        Load("<Performance Plan=""1.0"" Cost=""1.0""/>")
+
+        ' 8 x 106 px: Plan 1.0 puts the marker's tip at y = 53; only the lower part is repainted.
+        Dim pic = Part(Of PictureBox)("picPerformancePlan")
+        Using bmp As New Bitmap(pic.Width, pic.Height), g As Graphics = Graphics.FromImage(bmp)
+            Dim lower As New Rectangle(0, 50, pic.Width, pic.Height - 50)
+            g.SetClip(lower)
+            Dim onPaint = GetType(System.Windows.Forms.Control).GetMethod("OnPaint", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            onPaint.Invoke(pic, {New PaintEventArgs(g, lower)})
+            Assert.Equal(Color.Lime.ToArgb(), bmp.GetPixel(6, 53).ToArgb())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub UnknownElementThrowsMissingMember()
         Dim ex = Assert.Throws(Of MissingMemberException)(Sub() Load("<Budget Value=""1""/>"))
         Assert.Contains("setBudget", ex.Message)

@@ -87,5 +87,29 @@ namespace Motor.Tests
             Assert.Contains("enter motor mode", log);
             Assert.Contains("CAN 84047FF0A33337FF", log);
         }
+
+        [Fact]
+        public void CanToParaWithAnEmptyByteWarnsInsteadOfThrowing()
+        {
+            using (MainForm form = new MainForm())
+            {
+                form.Show();
+                TabPage convert = Field<TabPage>(form, "tabPageCoverTool");
+                ((TabControl)convert.Parent).SelectedTab = convert;
+                Field<TextBox>(form, "textBox_CanData3").Text = "";
+                string warning = null;
+                using (Timer closer = new Timer { Interval = 100 })
+                {
+                    closer.Tick += (s, e) =>
+                    {
+                        foreach (Form open in Application.OpenForms)
+                            if (open != form) { warning = open.Text; closer.Stop(); open.Close(); return; }
+                    };
+                    closer.Start();
+                    Field<Button>(form, "button_Can2Para").PerformClick();
+                }
+                Assert.Equal("Operational Indication", warning);
+            }
+        }
     }
 }

@@ -134,9 +134,10 @@ namespace Signin.Tests
             Assert.NotEqual("0", Field(json, "Id"));
             Assert.Contains("href='" + Site, Body(NewMail(mail, "Gracias por registrarte", since)));
 
-            json = b.Post("/Account/Index", "email", mail, "password", "Clave.123");
+            json = b.Post("/Account/Index", "email", mail, "password", "Clave.123", "recordar", "false");
             Assert.Equal("-1", Field(json, "Id"));
             Assert.Equal("/Home", Field(json, "Message"));
+            Assert.All(b.Cookies.GetCookies(new Uri(Site)).Cast<Cookie>(), c => Assert.Equal(DateTime.MinValue, c.Expires));   // not remembered
         }
 
         [Fact]

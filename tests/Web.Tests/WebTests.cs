@@ -41,6 +41,14 @@ namespace Web.Tests
             return Json.DeserializeObject(body);
         }
 
+        // Posts as the page's script does, with the page's anti-forgery token in the body.
+        static dynamic PostDesde(string pagina, string path)
+        {
+            Match t = Regex.Match(Page(pagina), "name=\"__RequestVerificationToken\"[^>]*value=\"([^\"]+)\"");
+            Assert.True(t.Success, pagina + " has no anti-forgery token");
+            return PostJson(path, "__RequestVerificationToken", t.Groups[1].Value);
+        }
+
         static string Unico(string prefijo) => prefijo + Guid.NewGuid().ToString("N").Substring(0, 8);
 
         // Adds a gasto through Gastos/Add and answers its IdGasto, found by searching its note.
@@ -119,11 +127,13 @@ namespace Web.Tests
         public void Gastos_DeleteRemovesAndZeroIsNotFound()
         {
             int id = NuevoGasto(Unico("borrar"));
-            dynamic r = GetJson("/Gastos/Delete?IdGasto=" + id);
+            Assert.False(Client.GetAsync("/Gastos/Delete?IdGasto=" + id).Result.IsSuccessStatusCode);   // a plain link deletes nothing
+            Assert.NotNull(PorId(id));
+            dynamic r = PostDesde("/Gastos", "/Gastos/Delete?IdGasto=" + id);
             Assert.True(r["IsSuccess"]);
             Assert.Equal("Se elimino el gasto", r["Message"]);
             Assert.Null(PorId(id));
-            r = GetJson("/Gastos/Delete?IdGasto=0");
+            r = PostDesde("/Gastos", "/Gastos/Delete?IdGasto=0");
             Assert.False(r["IsSuccess"]);
             Assert.Equal("No existe el gasto a eliminar", r["Message"]);
         }
@@ -174,15 +184,28 @@ namespace Web.Tests
             Assert.Contains("<td>Leones</td>", renglones);
             Assert.Contains("<td>Aguilas</td>", renglones);
 
-            dynamic p = GetJson("/Gastos/ProcesarCarga?FolioCarga=" + folio);
+            Assert.False(Client.GetAsync("/Gastos/ProcesarCarga?FolioCarga=" + folio).Result.IsSuccessStatusCode);
+            Assert.Contains(archivo, Page("/Gastos/ListaCargaQuinela"));
+            dynamic p = PostDesde("/Gastos/VistaCargaQuinela", "/Gastos/ProcesarCarga?FolioCarga=" + folio);
             Assert.Equal("Se proceso el folio", p["Message"]);
             Assert.DoesNotContain(archivo, Page("/Gastos/ListaCargaQuinela"));
         }
 
         [Fact]
+        public void Quiniela_UploadTakesOnlyExcelFiles()
+        {
+            string nombre = Unico("notas") + ".txt";
+            var form = new MultipartFormDataContent();
+            form.Add(new StringContent("no es una hoja"), "file", nombre);
+            dynamic up = Json.DeserializeObject(Client.PostAsync("/Gastos/FileUpload", form).Result.Content.ReadAsStringAsync().Result);
+            Assert.False(up["estatus"]);
+            Assert.DoesNotContain(nombre, Page("/Gastos/ListaCargaQuinela"));
+        }
+
+        [Fact]
         public void Quiniela_ProcesarCargaZeroIsNotFound()
         {
-            dynamic p = GetJson("/Gastos/ProcesarCarga?FolioCarga=0");
+            dynamic p = PostDesde("/Gastos/VistaCargaQuinela", "/Gastos/ProcesarCarga?FolioCarga=0");
             Assert.False(p["IsSuccess"]);
             Assert.Equal("No existe el folio de carga a procesar", p["Message"]);
         }

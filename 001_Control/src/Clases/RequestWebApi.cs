@@ -33,8 +33,8 @@ namespace Control.Clases
                 {
                     data = streamReader.ReadToEnd();
                 }
-                data = data.TrimStart('"').TrimEnd('"');
-                data = data.Replace(@"\", "");
+                if (data.StartsWith("\""))
+                    data = JsonConvert.DeserializeObject<string>(data);
 
                 response.result = 1;
                 response.data = data;
@@ -66,8 +66,8 @@ namespace Control.Clases
 
                 using (var streamWriter = new StreamWriter(request.GetRequestStream()))
                 {
-                    streamWriter.Write(serializedResult1);
-                    streamWriter.Write(serializedResult2);
+                    streamWriter.Write("[" + serializedResult1 + ",");
+                    streamWriter.Write(serializedResult2 + "]");
                     streamWriter.Flush();
                 }
 
@@ -76,8 +76,8 @@ namespace Control.Clases
                 {
                     data = streamReader.ReadToEnd();
                 }
-                data = data.TrimStart('"').TrimEnd('"');
-                data = data.Replace(@"\", "");
+                if (data.StartsWith("\""))
+                    data = JsonConvert.DeserializeObject<string>(data);
 
                 response.result = 1;
                 response.data = data;

@@ -24,7 +24,7 @@ namespace Control.Controllers
             int resultado = 0;
             string result = "El usuario y/o contraseña son incorrectos.";
 
-            recordar = recordar == null ? false : true;
+            recordar = recordar ?? false;
             
            
             bool resultvalid = oUsuariosBL.ExisteUsuarioCorreo(email);
@@ -210,7 +210,10 @@ namespace Control.Controllers
                     Telefono = lst[0].Telefono
                 });
 
-                result = "Se actualizó la contraseña correctamente, ya puede entrar al sistema GASTOS.WEB.";
+                if (reg)
+                    result = "Se actualizó la contraseña correctamente, ya puede entrar al sistema GASTOS.WEB.";
+                else
+                    result = "Disculpe las molestias, por el momento no podemos conectarnos con el servidor, intentelo nuevamente.";
             }
             else
             {

@@ -129,8 +129,11 @@ namespace Control.Controllers
 
 
 
-                IsSuccess = true;
-                result = "Se actualizo el gasto";
+                if (reg)
+                {
+                    IsSuccess = true;
+                    result = "Se actualizo el gasto";
+                }
 
             }
             else
@@ -203,8 +206,11 @@ namespace Control.Controllers
                     
                 });
 
-                IsSuccess = true;
-                result = "Se actualizo el gasto";
+                if (reg)
+                {
+                    IsSuccess = true;
+                    result = "Se actualizo el gasto";
+                }
 
             }
             else
@@ -218,6 +224,8 @@ namespace Control.Controllers
             return Json(new Response() { IsSuccess = IsSuccess, Message = result, Id = resultado }, JsonRequestBehavior.AllowGet);
         }
 
+        [HttpPost]
+        [ValidateAntiForgeryToken]
         public JsonResult Delete(string IdGasto)
         {
             Control.BussinesLogic.GastosBL oGastoBL = new Control.BussinesLogic.GastosBL();
@@ -236,8 +244,11 @@ namespace Control.Controllers
                     IdGasto =  resultado
                 });
 
-                IsSuccess = true;
-                result = "Se elimino el gasto";
+                if (reg)
+                {
+                    IsSuccess = true;
+                    result = "Se elimino el gasto";
+                }
 
             }
             else
@@ -341,7 +352,9 @@ namespace Control.Controllers
                         DateTime.Now.Second.ToString() +
                         DateTime.Now.Millisecond.ToString();
 
-                    string extension = Path.GetExtension(_file.FileName);
+                    string extension = Path.GetExtension(_file.FileName).ToLowerInvariant();
+                    if (extension != ".xlsx" && extension != ".xls")
+                        return Json(new { estatus = false, response = "Solo se aceptan archivos de Excel (.xlsx, .xls)" });
                     fName = fName + extension;
 
                     _file.SaveAs(pathServer + fName);
@@ -415,6 +428,8 @@ namespace Control.Controllers
         }
 
 
+        [HttpPost]
+        [ValidateAntiForgeryToken]
         public JsonResult ProcesarCarga(string FolioCarga)
         {
             Control.BussinesLogic.GastosBL oGastoBL = new Control.BussinesLogic.GastosBL();
@@ -433,8 +448,11 @@ namespace Control.Controllers
                     Id_Fol_Carga = resultado
                 });
 
-                IsSuccess = true;
-                result = "Se proceso el folio";
+                if (reg)
+                {
+                    IsSuccess = true;
+                    result = "Se proceso el folio";
+                }
 
             }
             else
