@@ -153,7 +153,9 @@ namespace Galvorio
         {
             System.Console.WriteLine("!!!   ---   Login, oldVersion: {0}", oldVersion);
             // Reading Token here may trigger the token fetch, which decides which login scheme
-            // applies.
+            // applies. No token from either endpoint means no login.
+            if (this.Token == null)
+                return false;
             if (this.Token.oldVersion)
             {
                 System.Console.WriteLine("Redirecting to OLD version!!!");
@@ -265,7 +267,8 @@ namespace Galvorio
                             System.Console.WriteLine("   setting {0} -> {1}", header, value);
                             break;
                         case "__RequestVerificationToken":
-                            token.TokInfo = value;  // getting TokenValue
+                            if (token != null)
+                                token.TokInfo = value;  // getting TokenValue
                             System.Console.WriteLine("   setting {0} -> {1}", header, value);
                             break;
                     }
@@ -277,8 +280,9 @@ namespace Galvorio
                         response.Cookies[i].Name, response.Cookies[i].Value, response.Cookies[i].Path, response.Cookies[i].Domain
                         );
                     // Response cookies overwrite the entries with the same names in the token's
-                    // cookie map.
-                    token.cookies[response.Cookies[i].Name] = response.Cookies[i].Value;
+                    // cookie map, when a token was given.
+                    if (token != null)
+                        token.cookies[response.Cookies[i].Name] = response.Cookies[i].Value;
                 }
 
                 using (Stream stream = response.GetResponseStream())
@@ -291,11 +295,11 @@ namespace Galvorio
             if (body == null)
                 return null;
 
-            // A router error reply carries a numeric code element. A normal reply without one
-            // makes the read or the conversion throw, and the catch below prints the exception and
-            // lets the body be returned.
-            dynamic dynXml = DynamicXml.Parse(body);
+            // A router error reply carries a numeric code element. A normal reply without one, or
+            // a body that is not XML, makes the parse, the read or the conversion throw, and the
+            // catch below prints the exception and lets the body be returned.
             try {
+                dynamic dynXml = DynamicXml.Parse(body);
                 int code = System.Convert.ToInt32(dynXml.code);
                 if ( code > 0 ) {
                     // Codes not in ErrorCodes are reported as "UNKNOWN".
@@ -324,6 +328,8 @@ namespace Galvorio
         public bool SwitchNetMode() {
             var uri = "net/net-mode";
             var body = Request(uri, this.Token);
+            if (body == null)
+                return false;
             dynamic XML = DynamicXml.Parse(body);
             string NetworkMode = XML.NetworkMode;
             string NetworkBand = XML.NetworkBand;

@@ -18,6 +18,7 @@ namespace Galvorio
             SHA256 sHA256 = SHA256.Create();
             byte[] data = System.Text.Encoding.UTF8.GetBytes(text);
             byte[] result = sHA256.ComputeHash(data);
+            sHA256.Dispose();
             string encShaString = ByteArrayToString(result).ToLower(); //Convert the byte array into a lowercase hex string.
 
             // Base64 is taken over the 64 hex characters, not the 32 raw hash bytes, so the result

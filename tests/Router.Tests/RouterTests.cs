@@ -24,7 +24,9 @@ public class RouterTests
     [Fact]
     public void Login_with_a_wrong_password_is_refused()
     {
-        Assert.False(new Router(Gateway, User, "wrong").Login());
+        var router = new Router(Gateway, User, "wrong");
+        Assert.False(router.Login());
+        Assert.False(router.Restart());   // the mode query is answered with error 125002
     }
 
     [Fact]
@@ -67,6 +69,15 @@ public class RouterTests
     {
         string body = new API(Gateway, User, Password).Request("webserver/SesTokInfo");
         Assert.Contains("<SesInfo>SessionID=", body);
+    }
+
+    [Fact]
+    public void Request_without_a_token_reads_a_reply_that_sets_a_cookie_and_token_header()
+    {
+        // The old firmware's accepted login sends a SessionID cookie and a fresh token header.
+        string body = new API(OldGateway, User, Password).Request("user/login", null,
+            new { Username = User, Password = Helpers.Base64Encode(Password) });
+        Assert.Contains("<response>OK</response>", body);
     }
 
     [Fact]
