@@ -10,14 +10,14 @@ namespace Routers
         string password;
 
         Timer Timer;
+        double interval = 1000;
 
         public double UpdateIntervalMS
         {
-            // Before Init there is no timer, so this reports 1000, which Init then uses as the
-            // first interval.
-            get { return (Timer == null) ? 1000 : Timer.Interval; }
-            // Setting this before Init throws, because the timer does not exist yet.
-            set { Timer.Interval = value; }
+            // Before Init there is no timer, so this reports the kept interval (1000 unless set),
+            // which Init then uses as the first interval.
+            get { return (Timer == null) ? interval : Timer.Interval; }
+            set { interval = value; if (Timer != null) Timer.Interval = value; }
         }
 
         public void Init(string gateway, string username, string password)
@@ -27,10 +27,10 @@ namespace Routers
             this.username = username;
             this.password = password;
 
-            // The timer is created but not started, so Timer_Elapsed fires only after something
-            // enables it.
+            // The timer starts here, so Timer_Elapsed fires every UpdateIntervalMS.
             Timer = new Timer(UpdateIntervalMS);
             Timer.Elapsed += Timer_Elapsed;
+            Timer.Start();
         }
 
         /// <summary>
