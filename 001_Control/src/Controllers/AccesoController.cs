@@ -25,8 +25,8 @@ namespace Control.Controllers
 
             try
             {
-                Acceso objacceso2 = objacceso.Valida_Acceso(usuario, Encriptado);
-                Acceso oDato = objacceso.Datos_Usuario(objacceso2);
+                Acceso oValidado = objacceso.Valida_Acceso(usuario, Encriptado);
+                Acceso oDato = objacceso.Datos_Usuario(oValidado);
 
                 string sDatos = "1|" + oDato.Usuario + "|" + oDato.Clave + "|1|" + "WEB|" + oDato.Id_Num_cnxSesion + "|" + "DatosUsuario_pUP" + "|" + oDato.Id_Usuario;
                 SessionHelper.AddUserToSession(sDatos, false);

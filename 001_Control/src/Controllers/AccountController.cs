@@ -27,8 +27,8 @@ namespace Control.Controllers
             recordar = recordar ?? false;
             
            
-            bool resultvalid = oUsuariosBL.ExisteUsuarioCorreo(email);
-            if (resultvalid)
+            bool existe = oUsuariosBL.ExisteUsuarioCorreo(email);
+            if (existe)
             {
                 List<Usuarios> lst = oUsuariosBL.DatosUsuario(email);
                 if (lst != null)
@@ -62,11 +62,11 @@ namespace Control.Controllers
             UsuariosBL oUsuariosBL = new UsuariosBL();
             string result = "";
             int resultado = 0;
-            bool valid = oUsuariosBL.ExisteUsuarioCorreo(CorreoElectronico);
-            if (!valid)
+            bool existe = oUsuariosBL.ExisteUsuarioCorreo(CorreoElectronico);
+            if (!existe)
             {
-                List<Usuarios> lst1 = oUsuariosBL.DatosUsuario(CorreoElectronico);
-                if (lst1.Count != 0)
+                List<Usuarios> lstExistentes = oUsuariosBL.DatosUsuario(CorreoElectronico);
+                if (lstExistentes.Count != 0)
                 {
                     result = "El usuario ya existe en nuestra base de datos, intente recuperar su cuenta para cambiar su contraseña.";
                 }
@@ -87,8 +87,8 @@ namespace Control.Controllers
                     if (reg)
                     {
 
-                        Uri a = new Uri(ToolsHelper.UrlOriginal(Request));
-                        string body = "Gracias por suscribirse al sistema de GASTOS.WEB, puede entrar con el usuario y contraseña registrada. <a href='" + a + "'>GASTOS.WEB</a>";
+                        Uri urlSitio = new Uri(ToolsHelper.UrlOriginal(Request));
+                        string body = "Gracias por suscribirse al sistema de GASTOS.WEB, puede entrar con el usuario y contraseña registrada. <a href='" + urlSitio + "'>GASTOS.WEB</a>";
                         ToolsHelper.SendMail(CorreoElectronico, "Gracias por registrarte a GASTOS.WEB", body);
                         result = "Te registraste correctamente, ya puedes entrar al sistema.";
 
@@ -120,8 +120,8 @@ namespace Control.Controllers
             UsuariosBL oUsuariosBL = new UsuariosBL();
             int resultado = 0;
             string result = "El correo no se encuentra registrado.";
-            bool valid = oUsuariosBL.ExisteUsuarioCorreo(CorreoElectronico);
-            if (valid)
+            bool existe = oUsuariosBL.ExisteUsuarioCorreo(CorreoElectronico);
+            if (existe)
             {
                 List<Usuarios> lst = oUsuariosBL.DatosUsuario(CorreoElectronico);
                 if (lst != null)

@@ -111,18 +111,17 @@ namespace Control.Controllers
             if (oGasto.IdGasto > 0)
             {
                 resultado = oGasto.IdGasto;
-                var unGasto = oGasto;
                 bool reg = oGastoBL.Actualizar(new Control.Models.Gasto()
                 {
-                    IdGasto = unGasto.IdGasto,
-                    Nom_Cuenta = unGasto.Nom_Cuenta,
-                    Año = unGasto.Año,
-                    Mes = unGasto.Mes,
-                    Día = unGasto.Día,
-                    Concepto = unGasto.Concepto,
-                    Importe = unGasto.Importe,
-                    Nota = unGasto.Nota,
-                    IdSubTransaccion = unGasto.IdSubTransaccion
+                    IdGasto = oGasto.IdGasto,
+                    Nom_Cuenta = oGasto.Nom_Cuenta,
+                    Año = oGasto.Año,
+                    Mes = oGasto.Mes,
+                    Día = oGasto.Día,
+                    Concepto = oGasto.Concepto,
+                    Importe = oGasto.Importe,
+                    Nota = oGasto.Nota,
+                    IdSubTransaccion = oGasto.IdSubTransaccion
 
                 });
 
@@ -191,18 +190,17 @@ namespace Control.Controllers
             if (oGasto.IdGasto > 0)
             {
                 resultado = oGasto.IdGasto;
-                var unGasto = oGasto;
                 bool reg = oGastoBL.Actualizar(new Control.Models.Gasto()
                 {
-                    IdGasto = unGasto.IdGasto,
-                    Nom_Cuenta = unGasto.Nom_Cuenta,
-                    Año = unGasto.Año,
-                    Mes = unGasto.Mes,
-                    Día = unGasto.Día,
-                    Concepto = unGasto.Concepto,
-                    Importe = unGasto.Importe,
-                    Nota = unGasto.Nota,
-                    IdSubTransaccion = unGasto.IdSubTransaccion
+                    IdGasto = oGasto.IdGasto,
+                    Nom_Cuenta = oGasto.Nom_Cuenta,
+                    Año = oGasto.Año,
+                    Mes = oGasto.Mes,
+                    Día = oGasto.Día,
+                    Concepto = oGasto.Concepto,
+                    Importe = oGasto.Importe,
+                    Nota = oGasto.Nota,
+                    IdSubTransaccion = oGasto.IdSubTransaccion
                     
                 });
 

@@ -20,15 +20,15 @@ namespace Control.Controllers
         {
             //View BAg
             ViewBag.Buscar = valSearch;
-            TransferenciasBL objingresosBL = new TransferenciasBL();
-            List<Transferencia> listIngresos = new List<Transferencia>();
+            TransferenciasBL objtransferenciasBL = new TransferenciasBL();
+            List<Transferencia> listTransferencias = new List<Transferencia>();
 
             if (String.IsNullOrEmpty(valSearch))
-                listIngresos = objingresosBL.Listar();
+                listTransferencias = objtransferenciasBL.Listar();
             else
-                listIngresos = objingresosBL.Buscar(valSearch);
+                listTransferencias = objtransferenciasBL.Buscar(valSearch);
             ViewBag.Order = val;
-            return PartialView(listIngresos);
+            return PartialView(listTransferencias);
         }
     }
 }

@@ -36,7 +36,7 @@ namespace Control.DataBase
                 string Respuesta = WA_Response.data.ToString();
                 if (Respuesta.Contains("ERROR"))
                 {
-                    throw new Exception(Respuesta.ToString());
+                    throw new Exception(Respuesta);
                 }
                 else if (Respuesta.Length == 0)
                 {
@@ -81,7 +81,7 @@ namespace Control.DataBase
                 string Respuesta = WA_Response.data.ToString();
                 if (Respuesta.Contains("ERROR"))
                 {
-                    throw new Exception(Respuesta.ToString());
+                    throw new Exception(Respuesta);
                 }
 
 
@@ -138,7 +138,7 @@ namespace Control.DataBase
                 string Respuesta = WA_Response.data.ToString();
                 if (Respuesta.Contains("ERROR"))
                 {
-                    throw new Exception(Respuesta.ToString());
+                    throw new Exception(Respuesta);
                 }
 
                 DataSet dt_response = JsonConvert.DeserializeObject<DataSet>(Respuesta);

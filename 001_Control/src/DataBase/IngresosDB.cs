@@ -16,33 +16,33 @@ namespace Control.DataBase
 
             try
             {
-                SqlConnection strCon = new System.Data.SqlClient.SqlConnection();
+                SqlConnection cnx = new System.Data.SqlClient.SqlConnection();
                 String strConect = ConfigurationManager.AppSettings["strCnxApp"].ToString();
-                strCon.ConnectionString = strConect;
+                cnx.ConnectionString = strConect;
 
-                clsStoredProcedure StoredProcedure = new clsStoredProcedure(strCon);
+                clsStoredProcedure StoredProcedure = new clsStoredProcedure(cnx);
                 StoredProcedure.reset();
                 StoredProcedure.parametros.add("LT");
                 DataSet objds = StoredProcedure.exec("Ingreso_pUP");
-                foreach (DataRow reader in objds.Tables[0].Rows)
+                foreach (DataRow row in objds.Tables[0].Rows)
                 {
-                    Ingreso dupentrada = new Ingreso
+                    Ingreso _ingreso = new Ingreso
                     {
-                        IdIngreso = Convert.ToInt32(reader["IdIngreso"]),
-                        Nom_Cuenta = reader["Nom_Cuenta"].ToString(),
-                        Año = Convert.ToInt16(reader["Año"]),
-                        Mes = Convert.ToInt16(reader["Mes"]),
-                        Día = Convert.ToInt16(reader["Día"]),
-                        Concepto = reader["Concepto"].ToString(),
-                        Importe = Convert.ToDecimal(reader["Importe"]),
-                        Nota = reader["Nota"].ToString(),
-                        IdSubTransaccion = Convert.ToInt32(reader["IdSubTransaccion"]),
+                        IdIngreso = Convert.ToInt32(row["IdIngreso"]),
+                        Nom_Cuenta = row["Nom_Cuenta"].ToString(),
+                        Año = Convert.ToInt16(row["Año"]),
+                        Mes = Convert.ToInt16(row["Mes"]),
+                        Día = Convert.ToInt16(row["Día"]),
+                        Concepto = row["Concepto"].ToString(),
+                        Importe = Convert.ToDecimal(row["Importe"]),
+                        Nota = row["Nota"].ToString(),
+                        IdSubTransaccion = Convert.ToInt32(row["IdSubTransaccion"]),
                     };
-                    Lista.Add(dupentrada);
+                    Lista.Add(_ingreso);
                 }
 
 
-                strCon.Close();
+                cnx.Close();
             }
             catch (Exception ex)
             {
@@ -58,34 +58,34 @@ namespace Control.DataBase
 
             try
             {
-                SqlConnection strCon = new System.Data.SqlClient.SqlConnection();
+                SqlConnection cnx = new System.Data.SqlClient.SqlConnection();
                 String strConect = ConfigurationManager.AppSettings["strCnxApp"].ToString();
-                strCon.ConnectionString = strConect;
+                cnx.ConnectionString = strConect;
 
-                clsStoredProcedure StoredProcedure = new clsStoredProcedure(strCon);
+                clsStoredProcedure StoredProcedure = new clsStoredProcedure(cnx);
                 StoredProcedure.reset();
                 StoredProcedure.parametros.add("LB");
                 StoredProcedure.parametros.add(Busqueda);
                 DataSet objds = StoredProcedure.exec("Ingreso_pUP");
-                foreach (DataRow reader in objds.Tables[0].Rows)
+                foreach (DataRow row in objds.Tables[0].Rows)
                 {
-                    Ingreso dupentrada = new Ingreso
+                    Ingreso _ingreso = new Ingreso
                     {
-                        IdIngreso = Convert.ToInt32(reader["IdIngreso"]),
-                        Nom_Cuenta = reader["Nom_Cuenta"].ToString(),
-                        Año = Convert.ToInt16(reader["Año"]),
-                        Mes = Convert.ToInt16(reader["Mes"]),
-                        Día = Convert.ToInt16(reader["Día"]),
-                        Concepto = reader["Concepto"].ToString(),
-                        Importe = Convert.ToDecimal(reader["Importe"]),
-                        Nota = reader["Nota"].ToString(),
-                        IdSubTransaccion = Convert.ToInt32(reader["IdSubTransaccion"]),
+                        IdIngreso = Convert.ToInt32(row["IdIngreso"]),
+                        Nom_Cuenta = row["Nom_Cuenta"].ToString(),
+                        Año = Convert.ToInt16(row["Año"]),
+                        Mes = Convert.ToInt16(row["Mes"]),
+                        Día = Convert.ToInt16(row["Día"]),
+                        Concepto = row["Concepto"].ToString(),
+                        Importe = Convert.ToDecimal(row["Importe"]),
+                        Nota = row["Nota"].ToString(),
+                        IdSubTransaccion = Convert.ToInt32(row["IdSubTransaccion"]),
                     };
-                    Lista.Add(dupentrada);
+                    Lista.Add(_ingreso);
                 }
 
 
-                strCon.Close();
+                cnx.Close();
             }
             catch (Exception ex)
             {
@@ -101,11 +101,11 @@ namespace Control.DataBase
 
             try
             {
-                SqlConnection strCon = new System.Data.SqlClient.SqlConnection();
+                SqlConnection cnx = new System.Data.SqlClient.SqlConnection();
                 String strConect = ConfigurationManager.AppSettings["strCnxApp"].ToString();
-                strCon.ConnectionString = strConect;
+                cnx.ConnectionString = strConect;
 
-                clsStoredProcedure StoredProcedure = new clsStoredProcedure(strCon);
+                clsStoredProcedure StoredProcedure = new clsStoredProcedure(cnx);
                 StoredProcedure.reset();
                 StoredProcedure.parametros.add("LG");
                 StoredProcedure.parametros.add();
@@ -118,25 +118,25 @@ namespace Control.DataBase
                 StoredProcedure.parametros.add();
                 StoredProcedure.parametros.add(IdIngreso);
                 DataSet objds = StoredProcedure.exec("Ingreso_pUP");
-                foreach (DataRow reader in objds.Tables[0].Rows)
+                foreach (DataRow row in objds.Tables[0].Rows)
                 {
-                    Ingreso dupentrada = new Ingreso
+                    Ingreso _ingreso = new Ingreso
                     {
-                        IdIngreso = Convert.ToInt32(reader["IdIngreso"]),
-                        Nom_Cuenta = reader["Nom_Cuenta"].ToString(),
-                        Año = Convert.ToInt16(reader["Año"]),
-                        Mes = Convert.ToInt16(reader["Mes"]),
-                        Día = Convert.ToInt16(reader["Día"]),
-                        Concepto = reader["Concepto"].ToString(),
-                        Importe = Convert.ToDecimal(reader["Importe"]),
-                        Nota = reader["Nota"].ToString(),
-                        IdSubTransaccion = Convert.ToInt32(reader["IdSubTransaccion"]),
+                        IdIngreso = Convert.ToInt32(row["IdIngreso"]),
+                        Nom_Cuenta = row["Nom_Cuenta"].ToString(),
+                        Año = Convert.ToInt16(row["Año"]),
+                        Mes = Convert.ToInt16(row["Mes"]),
+                        Día = Convert.ToInt16(row["Día"]),
+                        Concepto = row["Concepto"].ToString(),
+                        Importe = Convert.ToDecimal(row["Importe"]),
+                        Nota = row["Nota"].ToString(),
+                        IdSubTransaccion = Convert.ToInt32(row["IdSubTransaccion"]),
                     };
-                    Lista.Add(dupentrada);
+                    Lista.Add(_ingreso);
                 }
 
 
-                strCon.Close();
+                cnx.Close();
             }
             catch (Exception ex)
             {
@@ -151,11 +151,11 @@ namespace Control.DataBase
             bool bpaso = false;
             try
             {
-                SqlConnection strCon = new System.Data.SqlClient.SqlConnection();
+                SqlConnection cnx = new System.Data.SqlClient.SqlConnection();
                 String strConect = ConfigurationManager.AppSettings["strCnxApp"].ToString();
-                strCon.ConnectionString = strConect;
+                cnx.ConnectionString = strConect;
 
-                clsStoredProcedure StoredProcedure = new clsStoredProcedure(strCon);
+                clsStoredProcedure StoredProcedure = new clsStoredProcedure(cnx);
                 StoredProcedure.reset();
                 StoredProcedure.parametros.add("I");
                 StoredProcedure.parametros.add();
@@ -169,7 +169,7 @@ namespace Control.DataBase
 
                 StoredProcedure.exec("Ingreso_pUP");
                 bpaso = true;
-                strCon.Close();
+                cnx.Close();
             }
             catch (Exception ex)
             {
@@ -183,11 +183,11 @@ namespace Control.DataBase
             bool bpaso = false;
             try
             {
-                SqlConnection strCon = new System.Data.SqlClient.SqlConnection();
+                SqlConnection cnx = new System.Data.SqlClient.SqlConnection();
                 String strConect = ConfigurationManager.AppSettings["strCnxApp"].ToString();
-                strCon.ConnectionString = strConect;
+                cnx.ConnectionString = strConect;
 
-                clsStoredProcedure StoredProcedure = new clsStoredProcedure(strCon);
+                clsStoredProcedure StoredProcedure = new clsStoredProcedure(cnx);
                 StoredProcedure.reset();
 
                 StoredProcedure.parametros.add("U");
@@ -204,7 +204,7 @@ namespace Control.DataBase
 
                 StoredProcedure.exec("Ingreso_pUP");
                 bpaso = true;
-                strCon.Close();
+                cnx.Close();
             }
             catch (Exception ex)
             {
@@ -218,11 +218,11 @@ namespace Control.DataBase
             bool bpaso = false;
             try
             {
-                SqlConnection strCon = new System.Data.SqlClient.SqlConnection();
+                SqlConnection cnx = new System.Data.SqlClient.SqlConnection();
                 String strConect = ConfigurationManager.AppSettings["strCnxApp"].ToString();
-                strCon.ConnectionString = strConect;
+                cnx.ConnectionString = strConect;
 
-                clsStoredProcedure StoredProcedure = new clsStoredProcedure(strCon);
+                clsStoredProcedure StoredProcedure = new clsStoredProcedure(cnx);
                 StoredProcedure.reset();
 
                 StoredProcedure.parametros.add("D");
@@ -237,7 +237,7 @@ namespace Control.DataBase
                 StoredProcedure.parametros.add(ingreso.IdIngreso);
                 StoredProcedure.exec("Ingreso_pUP");
                 bpaso = true;
-                strCon.Close();
+                cnx.Close();
             }
             catch (Exception ex)
             {

@@ -17,34 +17,34 @@ namespace Control.DataBase
 
             try
             {
-                SqlConnection strCon = new System.Data.SqlClient.SqlConnection();
+                SqlConnection cnx = new System.Data.SqlClient.SqlConnection();
                 String strConect = ConfigurationManager.AppSettings["strCnxApp"].ToString();
-                strCon.ConnectionString = strConect;
+                cnx.ConnectionString = strConect;
 
-                clsStoredProcedure StoredProcedure = new clsStoredProcedure(strCon);
+                clsStoredProcedure StoredProcedure = new clsStoredProcedure(cnx);
                 StoredProcedure.reset();
                 StoredProcedure.parametros.add("LT");
                 DataSet objds = StoredProcedure.exec("Transferencia_pUP");
-                foreach (DataRow reader in objds.Tables[0].Rows)
+                foreach (DataRow row in objds.Tables[0].Rows)
                 {
-                    Transferencia dupentrada = new Transferencia
+                    Transferencia _transferencia = new Transferencia
                     {
-                        IdTransferencia = Convert.ToInt32(reader["IdTransferencia"]),
-                        Nom_Cuenta_Origen = reader["Nom_Cuenta_Origen"].ToString(),
-                        Nom_Cuenta_Destino = reader["Nom_Cuenta_Destino"].ToString(),
-                        Año = Convert.ToInt16(reader["Año"]),
-                        Mes = Convert.ToInt16(reader["Mes"]),
-                        Día = Convert.ToInt16(reader["Día"]),
-                        Concepto = reader["Concepto"].ToString(),
-                        Importe = Convert.ToDecimal(reader["Importe"]),
-                        Nota = reader["Nota"].ToString(),
-                        IdSubTransaccion = Convert.ToInt32(reader["IdSubTransaccion"]),
+                        IdTransferencia = Convert.ToInt32(row["IdTransferencia"]),
+                        Nom_Cuenta_Origen = row["Nom_Cuenta_Origen"].ToString(),
+                        Nom_Cuenta_Destino = row["Nom_Cuenta_Destino"].ToString(),
+                        Año = Convert.ToInt16(row["Año"]),
+                        Mes = Convert.ToInt16(row["Mes"]),
+                        Día = Convert.ToInt16(row["Día"]),
+                        Concepto = row["Concepto"].ToString(),
+                        Importe = Convert.ToDecimal(row["Importe"]),
+                        Nota = row["Nota"].ToString(),
+                        IdSubTransaccion = Convert.ToInt32(row["IdSubTransaccion"]),
                     };
-                    Lista.Add(dupentrada);
+                    Lista.Add(_transferencia);
                 }
 
 
-                strCon.Close();
+                cnx.Close();
             }
             catch (Exception ex)
             {
@@ -60,35 +60,35 @@ namespace Control.DataBase
 
             try
             {
-                SqlConnection strCon = new System.Data.SqlClient.SqlConnection();
+                SqlConnection cnx = new System.Data.SqlClient.SqlConnection();
                 String strConect = ConfigurationManager.AppSettings["strCnxApp"].ToString();
-                strCon.ConnectionString = strConect;
+                cnx.ConnectionString = strConect;
 
-                clsStoredProcedure StoredProcedure = new clsStoredProcedure(strCon);
+                clsStoredProcedure StoredProcedure = new clsStoredProcedure(cnx);
                 StoredProcedure.reset();
                 StoredProcedure.parametros.add("LB");
                 StoredProcedure.parametros.add(Busqueda);
                 DataSet objds = StoredProcedure.exec("Transferencia_pUP");
-                foreach (DataRow reader in objds.Tables[0].Rows)
+                foreach (DataRow row in objds.Tables[0].Rows)
                 {
-                    Transferencia dupentrada = new Transferencia
+                    Transferencia _transferencia = new Transferencia
                     {
-                        IdTransferencia = Convert.ToInt32(reader["IdTransferencia"]),
-                        Nom_Cuenta_Origen = reader["Nom_Cuenta_Origen"].ToString(),
-                        Nom_Cuenta_Destino = reader["Nom_Cuenta_Destino"].ToString(),
-                        Año = Convert.ToInt16(reader["Año"]),
-                        Mes = Convert.ToInt16(reader["Mes"]),
-                        Día = Convert.ToInt16(reader["Día"]),
-                        Concepto = reader["Concepto"].ToString(),
-                        Importe = Convert.ToDecimal(reader["Importe"]),
-                        Nota = reader["Nota"].ToString(),
-                        IdSubTransaccion = Convert.ToInt32(reader["IdSubTransaccion"]),
+                        IdTransferencia = Convert.ToInt32(row["IdTransferencia"]),
+                        Nom_Cuenta_Origen = row["Nom_Cuenta_Origen"].ToString(),
+                        Nom_Cuenta_Destino = row["Nom_Cuenta_Destino"].ToString(),
+                        Año = Convert.ToInt16(row["Año"]),
+                        Mes = Convert.ToInt16(row["Mes"]),
+                        Día = Convert.ToInt16(row["Día"]),
+                        Concepto = row["Concepto"].ToString(),
+                        Importe = Convert.ToDecimal(row["Importe"]),
+                        Nota = row["Nota"].ToString(),
+                        IdSubTransaccion = Convert.ToInt32(row["IdSubTransaccion"]),
                     };
-                    Lista.Add(dupentrada);
+                    Lista.Add(_transferencia);
                 }
 
 
-                strCon.Close();
+                cnx.Close();
             }
             catch (Exception ex)
             {
@@ -104,11 +104,11 @@ namespace Control.DataBase
 
             try
             {
-                SqlConnection strCon = new System.Data.SqlClient.SqlConnection();
+                SqlConnection cnx = new System.Data.SqlClient.SqlConnection();
                 String strConect = ConfigurationManager.AppSettings["strCnxApp"].ToString();
-                strCon.ConnectionString = strConect;
+                cnx.ConnectionString = strConect;
 
-                clsStoredProcedure StoredProcedure = new clsStoredProcedure(strCon);
+                clsStoredProcedure StoredProcedure = new clsStoredProcedure(cnx);
                 StoredProcedure.reset();
                 StoredProcedure.parametros.add("LG");
                 StoredProcedure.parametros.add();
@@ -122,26 +122,26 @@ namespace Control.DataBase
                 StoredProcedure.parametros.add();
                 StoredProcedure.parametros.add(IdTransferencia);
                 DataSet objds = StoredProcedure.exec("Transferencia_pUP");
-                foreach (DataRow reader in objds.Tables[0].Rows)
+                foreach (DataRow row in objds.Tables[0].Rows)
                 {
-                    Transferencia dupentrada = new Transferencia
+                    Transferencia _transferencia = new Transferencia
                     {
-                        IdTransferencia = Convert.ToInt32(reader["IdTransferencia"]),
-                        Nom_Cuenta_Origen = reader["Nom_Cuenta_Origen"].ToString(),
-                        Nom_Cuenta_Destino = reader["Nom_Cuenta_Destino"].ToString(),
-                        Año = Convert.ToInt16(reader["Año"]),
-                        Mes = Convert.ToInt16(reader["Mes"]),
-                        Día = Convert.ToInt16(reader["Día"]),
-                        Concepto = reader["Concepto"].ToString(),
-                        Importe = Convert.ToDecimal(reader["Importe"]),
-                        Nota = reader["Nota"].ToString(),
-                        IdSubTransaccion = Convert.ToInt32(reader["IdSubTransaccion"]),
+                        IdTransferencia = Convert.ToInt32(row["IdTransferencia"]),
+                        Nom_Cuenta_Origen = row["Nom_Cuenta_Origen"].ToString(),
+                        Nom_Cuenta_Destino = row["Nom_Cuenta_Destino"].ToString(),
+                        Año = Convert.ToInt16(row["Año"]),
+                        Mes = Convert.ToInt16(row["Mes"]),
+                        Día = Convert.ToInt16(row["Día"]),
+                        Concepto = row["Concepto"].ToString(),
+                        Importe = Convert.ToDecimal(row["Importe"]),
+                        Nota = row["Nota"].ToString(),
+                        IdSubTransaccion = Convert.ToInt32(row["IdSubTransaccion"]),
                     };
-                    Lista.Add(dupentrada);
+                    Lista.Add(_transferencia);
                 }
 
 
-                strCon.Close();
+                cnx.Close();
             }
             catch (Exception ex)
             {
@@ -156,11 +156,11 @@ namespace Control.DataBase
             bool bpaso = false;
             try
             {
-                SqlConnection strCon = new System.Data.SqlClient.SqlConnection();
+                SqlConnection cnx = new System.Data.SqlClient.SqlConnection();
                 String strConect = ConfigurationManager.AppSettings["strCnxApp"].ToString();
-                strCon.ConnectionString = strConect;
+                cnx.ConnectionString = strConect;
 
-                clsStoredProcedure StoredProcedure = new clsStoredProcedure(strCon);
+                clsStoredProcedure StoredProcedure = new clsStoredProcedure(cnx);
                 StoredProcedure.reset();
                 StoredProcedure.parametros.add("I");
                 StoredProcedure.parametros.add();
@@ -175,7 +175,7 @@ namespace Control.DataBase
 
                 StoredProcedure.exec("Transferencia_pUP");
                 bpaso = true;
-                strCon.Close();
+                cnx.Close();
             }
             catch (Exception ex)
             {
@@ -189,11 +189,11 @@ namespace Control.DataBase
             bool bpaso = false;
             try
             {
-                SqlConnection strCon = new System.Data.SqlClient.SqlConnection();
+                SqlConnection cnx = new System.Data.SqlClient.SqlConnection();
                 String strConect = ConfigurationManager.AppSettings["strCnxApp"].ToString();
-                strCon.ConnectionString = strConect;
+                cnx.ConnectionString = strConect;
 
-                clsStoredProcedure StoredProcedure = new clsStoredProcedure(strCon);
+                clsStoredProcedure StoredProcedure = new clsStoredProcedure(cnx);
                 StoredProcedure.reset();
 
                 StoredProcedure.parametros.add("U");
@@ -211,7 +211,7 @@ namespace Control.DataBase
 
                 StoredProcedure.exec("Transferencia_pUP");
                 bpaso = true;
-                strCon.Close();
+                cnx.Close();
             }
             catch (Exception ex)
             {
@@ -225,11 +225,11 @@ namespace Control.DataBase
             bool bpaso = false;
             try
             {
-                SqlConnection strCon = new System.Data.SqlClient.SqlConnection();
+                SqlConnection cnx = new System.Data.SqlClient.SqlConnection();
                 String strConect = ConfigurationManager.AppSettings["strCnxApp"].ToString();
-                strCon.ConnectionString = strConect;
+                cnx.ConnectionString = strConect;
 
-                clsStoredProcedure StoredProcedure = new clsStoredProcedure(strCon);
+                clsStoredProcedure StoredProcedure = new clsStoredProcedure(cnx);
                 StoredProcedure.reset();
 
                 StoredProcedure.parametros.add("D");
@@ -245,7 +245,7 @@ namespace Control.DataBase
                 StoredProcedure.parametros.add(transferencia.IdTransferencia);
                 StoredProcedure.exec("Transferencia_pUP");
                 bpaso = true;
-                strCon.Close();
+                cnx.Close();
             }
             catch (Exception ex)
             {

@@ -16,32 +16,32 @@ namespace Control.DataBase
 
             try
             {
-                SqlConnection strCon = new System.Data.SqlClient.SqlConnection();
+                SqlConnection cnx = new System.Data.SqlClient.SqlConnection();
                 String strConect = ConfigurationManager.AppSettings["strCnxApp"].ToString();
-                strCon.ConnectionString = strConect;
+                cnx.ConnectionString = strConect;
 
-                clsStoredProcedure StoredProcedure = new clsStoredProcedure(strCon);
+                clsStoredProcedure StoredProcedure = new clsStoredProcedure(cnx);
                 StoredProcedure.reset();
                 StoredProcedure.parametros.add("LT");
                 DataSet objds = StoredProcedure.exec("Usuarios_pUP");
-                foreach (DataRow reader in objds.Tables[0].Rows)
+                foreach (DataRow row in objds.Tables[0].Rows)
                 {
-                    Usuarios dupentrada = new Usuarios
+                    Usuarios _usuario = new Usuarios
                     {
-                        Id = Convert.ToInt32(reader["Id"]),
-                        CorreoElectronico = reader["CorreoElectronico"].ToString(),
-                        Password = reader["Password"].ToString(),
-                        Telefono = reader["Telefono"].ToString(),
-                        Nombres = reader["Nombres"].ToString(),
-                        Fecha = Convert.ToDateTime(reader["Fecha"]),
-                        Rol_Id = Convert.ToInt32(reader["Rol_Id"]),
-                        Token = reader["Token"].ToString()
+                        Id = Convert.ToInt32(row["Id"]),
+                        CorreoElectronico = row["CorreoElectronico"].ToString(),
+                        Password = row["Password"].ToString(),
+                        Telefono = row["Telefono"].ToString(),
+                        Nombres = row["Nombres"].ToString(),
+                        Fecha = Convert.ToDateTime(row["Fecha"]),
+                        Rol_Id = Convert.ToInt32(row["Rol_Id"]),
+                        Token = row["Token"].ToString()
                     };
-                    Lista.Add(dupentrada);
+                    Lista.Add(_usuario);
                 }
 
 
-                strCon.Close();
+                cnx.Close();
             }
             catch (Exception ex)
             {
@@ -56,11 +56,11 @@ namespace Control.DataBase
             bool bpaso = false;
             try
             {
-                SqlConnection strCon = new System.Data.SqlClient.SqlConnection();
+                SqlConnection cnx = new System.Data.SqlClient.SqlConnection();
                 String strConect = ConfigurationManager.AppSettings["strCnxApp"].ToString();
-                strCon.ConnectionString = strConect;
+                cnx.ConnectionString = strConect;
 
-                clsStoredProcedure StoredProcedure = new clsStoredProcedure(strCon);
+                clsStoredProcedure StoredProcedure = new clsStoredProcedure(cnx);
                 StoredProcedure.reset();
                 StoredProcedure.parametros.add("BI");
                 StoredProcedure.parametros.add();
@@ -76,7 +76,7 @@ namespace Control.DataBase
                 if (Convert.ToInt16(existe) == 1)
                     bpaso = true;
 
-                strCon.Close();
+                cnx.Close();
             }
             catch (Exception ex)
             {
@@ -90,11 +90,11 @@ namespace Control.DataBase
             bool bpaso = false;
             try
             {
-                SqlConnection strCon = new System.Data.SqlClient.SqlConnection();
+                SqlConnection cnx = new System.Data.SqlClient.SqlConnection();
                 String strConect = ConfigurationManager.AppSettings["strCnxApp"].ToString();
-                strCon.ConnectionString = strConect;
+                cnx.ConnectionString = strConect;
 
-                clsStoredProcedure StoredProcedure = new clsStoredProcedure(strCon);
+                clsStoredProcedure StoredProcedure = new clsStoredProcedure(cnx);
                 StoredProcedure.reset();
                 StoredProcedure.parametros.add("BC");
                 StoredProcedure.parametros.add(correoelectronico);
@@ -104,7 +104,7 @@ namespace Control.DataBase
                 if (Convert.ToInt16(existe) == 1)
                     bpaso = true;
 
-                strCon.Close();
+                cnx.Close();
             }
             catch (Exception ex)
             {
@@ -118,11 +118,11 @@ namespace Control.DataBase
             bool bpaso = false;
             try
             {
-                SqlConnection strCon = new System.Data.SqlClient.SqlConnection();
+                SqlConnection cnx = new System.Data.SqlClient.SqlConnection();
                 String strConect = ConfigurationManager.AppSettings["strCnxApp"].ToString();
-                strCon.ConnectionString = strConect;
+                cnx.ConnectionString = strConect;
 
-                clsStoredProcedure StoredProcedure = new clsStoredProcedure(strCon);
+                clsStoredProcedure StoredProcedure = new clsStoredProcedure(cnx);
                 StoredProcedure.reset();
                 StoredProcedure.parametros.add("BP");
                 StoredProcedure.parametros.add(correoelectronico);
@@ -133,7 +133,7 @@ namespace Control.DataBase
                 if (Convert.ToInt16(existe) == 1)
                     bpaso = true;
 
-                strCon.Close();
+                cnx.Close();
             }
             catch (Exception ex)
             {
@@ -148,11 +148,11 @@ namespace Control.DataBase
 
             try
             {
-                SqlConnection strCon = new System.Data.SqlClient.SqlConnection();
+                SqlConnection cnx = new System.Data.SqlClient.SqlConnection();
                 String strConect = ConfigurationManager.AppSettings["strCnxApp"].ToString();
-                strCon.ConnectionString = strConect;
+                cnx.ConnectionString = strConect;
 
-                clsStoredProcedure StoredProcedure = new clsStoredProcedure(strCon);
+                clsStoredProcedure StoredProcedure = new clsStoredProcedure(cnx);
                 StoredProcedure.reset();
                 StoredProcedure.parametros.add("LU");
                 StoredProcedure.parametros.add();
@@ -163,24 +163,24 @@ namespace Control.DataBase
                 StoredProcedure.parametros.add();
                 StoredProcedure.parametros.add(Id);
                 DataSet objds = StoredProcedure.exec("Usuarios_pUP");
-                foreach (DataRow reader in objds.Tables[0].Rows)
+                foreach (DataRow row in objds.Tables[0].Rows)
                 {
-                    Usuarios dupentrada = new Usuarios
+                    Usuarios _usuario = new Usuarios
                     {
-                        Id = Convert.ToInt32(reader["Id"]),
-                        CorreoElectronico = reader["CorreoElectronico"].ToString(),
-                        Password = reader["Password"].ToString(),
-                        Telefono = reader["Telefono"].ToString(),
-                        Nombres = reader["Nombres"].ToString(),
-                        Fecha = Convert.ToDateTime(reader["Fecha"]),
-                        Rol_Id = Convert.ToInt32(reader["Rol_Id"]),
-                        Token = reader["Token"].ToString()
+                        Id = Convert.ToInt32(row["Id"]),
+                        CorreoElectronico = row["CorreoElectronico"].ToString(),
+                        Password = row["Password"].ToString(),
+                        Telefono = row["Telefono"].ToString(),
+                        Nombres = row["Nombres"].ToString(),
+                        Fecha = Convert.ToDateTime(row["Fecha"]),
+                        Rol_Id = Convert.ToInt32(row["Rol_Id"]),
+                        Token = row["Token"].ToString()
                     };
-                    Lista.Add(dupentrada);
+                    Lista.Add(_usuario);
                 }
 
 
-                strCon.Close();
+                cnx.Close();
             }
             catch (Exception ex)
             {
@@ -196,33 +196,33 @@ namespace Control.DataBase
 
             try
             {
-                SqlConnection strCon = new System.Data.SqlClient.SqlConnection();
+                SqlConnection cnx = new System.Data.SqlClient.SqlConnection();
                 String strConect = ConfigurationManager.AppSettings["strCnxApp"].ToString();
-                strCon.ConnectionString = strConect;
+                cnx.ConnectionString = strConect;
 
-                clsStoredProcedure StoredProcedure = new clsStoredProcedure(strCon);
+                clsStoredProcedure StoredProcedure = new clsStoredProcedure(cnx);
                 StoredProcedure.reset();
                 StoredProcedure.parametros.add("LC");
                 StoredProcedure.parametros.add(correoelectronico);
                 DataSet objds = StoredProcedure.exec("Usuarios_pUP");
-                foreach (DataRow reader in objds.Tables[0].Rows)
+                foreach (DataRow row in objds.Tables[0].Rows)
                 {
-                    Usuarios dupentrada = new Usuarios
+                    Usuarios _usuario = new Usuarios
                     {
-                        Id = Convert.ToInt32(reader["Id"]),
-                        CorreoElectronico = reader["CorreoElectronico"].ToString(),
-                        Password = reader["Password"].ToString(),
-                        Telefono = reader["Telefono"].ToString(),
-                        Nombres = reader["Nombres"].ToString(),
-                        Fecha = Convert.ToDateTime(reader["Fecha"]),
-                        Rol_Id = Convert.ToInt32(reader["Rol_Id"]),
-                        Token = reader["Token"].ToString()
+                        Id = Convert.ToInt32(row["Id"]),
+                        CorreoElectronico = row["CorreoElectronico"].ToString(),
+                        Password = row["Password"].ToString(),
+                        Telefono = row["Telefono"].ToString(),
+                        Nombres = row["Nombres"].ToString(),
+                        Fecha = Convert.ToDateTime(row["Fecha"]),
+                        Rol_Id = Convert.ToInt32(row["Rol_Id"]),
+                        Token = row["Token"].ToString()
                     };
-                    Lista.Add(dupentrada);
+                    Lista.Add(_usuario);
                 }
 
 
-                strCon.Close();
+                cnx.Close();
             }
             catch (Exception ex)
             {
@@ -238,11 +238,11 @@ namespace Control.DataBase
 
             try
             {
-                SqlConnection strCon = new System.Data.SqlClient.SqlConnection();
+                SqlConnection cnx = new System.Data.SqlClient.SqlConnection();
                 String strConect = ConfigurationManager.AppSettings["strCnxApp"].ToString();
-                strCon.ConnectionString = strConect;
+                cnx.ConnectionString = strConect;
 
-                clsStoredProcedure StoredProcedure = new clsStoredProcedure(strCon);
+                clsStoredProcedure StoredProcedure = new clsStoredProcedure(cnx);
                 StoredProcedure.reset();
                 StoredProcedure.parametros.add("LK");
                 StoredProcedure.parametros.add();
@@ -252,24 +252,24 @@ namespace Control.DataBase
                 StoredProcedure.parametros.add();
                 StoredProcedure.parametros.add(Token);
                 DataSet objds = StoredProcedure.exec("Usuarios_pUP");
-                foreach (DataRow reader in objds.Tables[0].Rows)
+                foreach (DataRow row in objds.Tables[0].Rows)
                 {
-                    Usuarios dupentrada = new Usuarios
+                    Usuarios _usuario = new Usuarios
                     {
-                        Id = Convert.ToInt32(reader["Id"]),
-                        CorreoElectronico = reader["CorreoElectronico"].ToString(),
-                        Password = reader["Password"].ToString(),
-                        Telefono = reader["Telefono"].ToString(),
-                        Nombres = reader["Nombres"].ToString(),
-                        Fecha = Convert.ToDateTime(reader["Fecha"]),
-                        Rol_Id = Convert.ToInt32(reader["Rol_Id"]),
-                        Token = reader["Token"].ToString()
+                        Id = Convert.ToInt32(row["Id"]),
+                        CorreoElectronico = row["CorreoElectronico"].ToString(),
+                        Password = row["Password"].ToString(),
+                        Telefono = row["Telefono"].ToString(),
+                        Nombres = row["Nombres"].ToString(),
+                        Fecha = Convert.ToDateTime(row["Fecha"]),
+                        Rol_Id = Convert.ToInt32(row["Rol_Id"]),
+                        Token = row["Token"].ToString()
                     };
-                    Lista.Add(dupentrada);
+                    Lista.Add(_usuario);
                 }
 
 
-                strCon.Close();
+                cnx.Close();
             }
             catch (Exception ex)
             {
@@ -285,11 +285,11 @@ namespace Control.DataBase
             String strToken=string.Empty;
             try
             {
-                SqlConnection strCon = new System.Data.SqlClient.SqlConnection();
+                SqlConnection cnx = new System.Data.SqlClient.SqlConnection();
                 String strConect = ConfigurationManager.AppSettings["strCnxApp"].ToString();
-                strCon.ConnectionString = strConect;
+                cnx.ConnectionString = strConect;
 
-                clsStoredProcedure StoredProcedure = new clsStoredProcedure(strCon);
+                clsStoredProcedure StoredProcedure = new clsStoredProcedure(cnx);
 
                 if (usuario.Token == null)
                     strToken = "";
@@ -306,7 +306,7 @@ namespace Control.DataBase
 
                 StoredProcedure.exec("Usuarios_pUP");
                 bpaso = true;
-                strCon.Close();
+                cnx.Close();
             }
             catch (Exception ex)
             {
@@ -320,11 +320,11 @@ namespace Control.DataBase
             bool bpaso = false;
             try
             {
-                SqlConnection strCon = new System.Data.SqlClient.SqlConnection();
+                SqlConnection cnx = new System.Data.SqlClient.SqlConnection();
                 String strConect = ConfigurationManager.AppSettings["strCnxApp"].ToString();
-                strCon.ConnectionString = strConect;
+                cnx.ConnectionString = strConect;
 
-                clsStoredProcedure StoredProcedure = new clsStoredProcedure(strCon);
+                clsStoredProcedure StoredProcedure = new clsStoredProcedure(cnx);
                 StoredProcedure.reset();
                 StoredProcedure.parametros.add("U");
                 StoredProcedure.parametros.add(usuario.CorreoElectronico);
@@ -338,7 +338,7 @@ namespace Control.DataBase
 
                 StoredProcedure.exec("Usuarios_pUP");
                 bpaso = true;
-                strCon.Close();
+                cnx.Close();
             }
             catch (Exception ex)
             {
@@ -352,11 +352,11 @@ namespace Control.DataBase
             bool bpaso = false;
             try
             {
-                SqlConnection strCon = new System.Data.SqlClient.SqlConnection();
+                SqlConnection cnx = new System.Data.SqlClient.SqlConnection();
                 String strConect = ConfigurationManager.AppSettings["strCnxApp"].ToString();
-                strCon.ConnectionString = strConect;
+                cnx.ConnectionString = strConect;
 
-                clsStoredProcedure StoredProcedure = new clsStoredProcedure(strCon);
+                clsStoredProcedure StoredProcedure = new clsStoredProcedure(cnx);
                 StoredProcedure.reset();
                 StoredProcedure.parametros.add("D");
                 StoredProcedure.parametros.add();
@@ -368,7 +368,7 @@ namespace Control.DataBase
                 StoredProcedure.parametros.add(usuario.Id);
                 StoredProcedure.exec("Usuarios_pUP");
                 bpaso = true;
-                strCon.Close();
+                cnx.Close();
             }
             catch (Exception ex)
             {
