@@ -63,7 +63,7 @@ namespace Control
         {
             DialogResult r = MessageBox.Show("Are you sure you want to turn off the software?", "Exit Instruction", MessageBoxButtons.YesNo, MessageBoxIcon.Question);
 
-            if (r.ToString() == "Yes")  //点击“确定”按钮
+            if (r == DialogResult.Yes)  //点击“确定”按钮
             {
 
                 if (serialPort.IsOpen)
@@ -91,17 +91,17 @@ namespace Control
                             //USB转串口设备拔出
                             if (comboxSerial.Text != null & Button_OperateSerial.Text == "Disconnect")
                             {
-                                bool isHavePort = true;
+                                bool portUnplugged = true;
                                 string[] sArray = SerialPort.GetPortNames();//获取可用串口
                                 foreach (string str in sArray)
                                 {
                                     if (str == serialPort.PortName)
                                     {
-                                        isHavePort = false; 
+                                        portUnplugged = false; 
                                     }
                                 }
 
-                                if (isHavePort == true)
+                                if (portUnplugged == true)
                                 {  
 
                                     if (serialPort.IsOpen)

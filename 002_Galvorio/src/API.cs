@@ -330,10 +330,10 @@ namespace Galvorio
             var body = Request(uri, this.Token);
             if (body == null)
                 return false;
-            dynamic XML = DynamicXml.Parse(body);
-            string NetworkMode = XML.NetworkMode;
-            string NetworkBand = XML.NetworkBand;
-            string LTEBand = XML.LTEBand;
+            dynamic dynXml = DynamicXml.Parse(body);
+            string NetworkMode = dynXml.NetworkMode;
+            string NetworkBand = dynXml.NetworkBand;
+            string LTEBand = dynXml.LTEBand;
 
             System.Console.WriteLine("Current mode: {0}", NetworkMode);
             // Toggles between two values: "00" becomes "03", and any other value, including "03",

@@ -15,10 +15,10 @@ namespace Galvorio
         /// </summary>
         public static string SHA256andBase64(string text)
         {
-            SHA256 sHA256 = SHA256.Create();
+            SHA256 sha256 = SHA256.Create();
             byte[] data = System.Text.Encoding.UTF8.GetBytes(text);
-            byte[] result = sHA256.ComputeHash(data);
-            sHA256.Dispose();
+            byte[] result = sha256.ComputeHash(data);
+            sha256.Dispose();
             string encShaString = ByteArrayToString(result).ToLower(); //Convert the byte array into a lowercase hex string.
 
             // Base64 is taken over the 64 hex characters, not the 32 raw hash bytes, so the result
