@@ -1,13 +1,13 @@
 #!/usr/bin/env bash
 # MariaDB for the web application: own datadir $RUN/mariadb, 127.0.0.1:3307, socket $RUN/mariadb.sock.
-# Each start (re)creates database Control from 001_Control/src/App_Data/schema.sql; user control/control.
+# Each start (re)creates database Control from Control/src/App_Data/schema.sql; user control/control.
 #   bash scripts/svc/10-mariadb.sh start|stop      (ROOT = repo root, RUN = state dir)
 . "$(dirname "$0")/../svc-common.sh"
 DATA=$RUN/mariadb
 SOCK=$RUN/mariadb.sock
 PID=$RUN/mariadb.pid
 LOG=$RUN/mariadb.log
-SCHEMA=$ROOT/001_Control/src/App_Data/schema.sql
+SCHEMA=$ROOT/Control/src/App_Data/schema.sql
 
 sql() { mariadb --no-defaults --socket="$SOCK" -uroot --default-character-set=utf8mb4 "$@"; }
 
